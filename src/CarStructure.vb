@@ -218,14 +218,15 @@ Public Class CarStructure
     End Function
 
     ''' <summary>
-    ''' data is laid out as MMDDYYYY, then hhmm, then a final A or P. Any last character other than
-    ''' "A" adds 12 hours. For example, "102619850121A" gives 26 Oct 1985, 01:21.
+    ''' data is laid out as MMDDYYYY, then hhmm, then a final A or P. The 12 o'clock hour counts as
+    ''' 0, and any last character other than "A" adds 12 hours. For example, "102619850121A" gives
+    ''' 26 Oct 1985, 01:21, and "102619851230P" gives 12:30.
     ''' </summary>
     Public Shared Function getData(ByVal data As String) As Date
         Dim d As Date = DateSerial(data.Substring(4, 4), data.Substring(0, 2), data.Substring(2, 2))
         If Microsoft.VisualBasic.Right(data, 1) = "A" Then
-            d = d.AddHours(CInt(Microsoft.VisualBasic.Right(data, 5).Substring(0, 2)))
-        Else : d = d.AddHours(CInt(Microsoft.VisualBasic.Right(data, 5).Substring(0, 2)) + 12)
+            d = d.AddHours(CInt(Microsoft.VisualBasic.Right(data, 5).Substring(0, 2)) Mod 12)
+        Else : d = d.AddHours(CInt(Microsoft.VisualBasic.Right(data, 5).Substring(0, 2)) Mod 12 + 12)
         End If
         d = d.AddMinutes(CInt(Microsoft.VisualBasic.Right(data, 5).Substring(2, 2)))
         Return d

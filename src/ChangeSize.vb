@@ -26,6 +26,9 @@ Public Class ChangeSize
     Public WithEvents tKeys As GTA.Timer
     Public WithEvents MenuIndexDetect As GTA.Timer
     Sub New()
+        CarStructure.ConfFile = GTA.SettingsFile.Open("common\data\tt_settings.dat")
+        CarStructure.ConfFile.Load()
+        My.Settings.Size = CarStructure.ConfFile.GetValueInteger("Size", "SETTINGS", My.Settings.Size)
         ' Runs before any timer starts, so the rectangles exist before the first draw. tKeys is
         ' created here but not started; only Press starts it.
         UpdateSize()

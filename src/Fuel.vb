@@ -14,6 +14,7 @@ Public Class Fuel
         Me.GUID = My.Settings.FuelGUID
         CarStructure.ConfFile = SettingsFile.Open("common\data\tt_settings.dat")
         CarStructure.ConfFile.Load()
+        TTKeys.FuelReload = CarStructure.ConfFile.GetValueKey("FuelReload", "KEYS", Keys.None)
         BindScriptCommand("startblink", AddressOf StartBlink)
         tBlinkEmpty = New GTA.Timer()
         ' This is the delay before the first switch to off.

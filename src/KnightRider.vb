@@ -67,7 +67,7 @@ Public Class KnightRider
         TTKeys.KittScanner = ini.GetValueKey("KittScanner", "KEYS", Keys.F4)
         TTKeys.KittSelectWeapon = ini.GetValueKey("KittSelectWeapon", "KEYS", Keys.F6)
         TTKeys.KittTurboBoost = ini.GetValueKey("KittTurboBoost", "KEYS", Keys.LShiftKey)
-        TTKeys.KittSuperPursuitMode = ini.GetValueKey("KittSPMConversion", "KEYS", Keys.F5)
+        TTKeys.KittSuperPursuitMode = ini.GetValueKey("KittSuperPursuitMode", "KEYS", Keys.F5)
 
     End Sub
     ''' <summary>
@@ -239,7 +239,7 @@ Public Class KnightRider
         If Player.Character.isInVehicle And Not IsInConv Then
             If Player.Character.CurrentVehicle.Model = Kitt Or Player.Character.CurrentVehicle.Model = SPM Then
                 ini.Load()
-                Key = ini.GetValueKey("Scanner", "KEYS", Keys.F4)
+                Key = ini.GetValueKey("KittScanner", "KEYS", Keys.F4)
                 If e.Key = Key Then
                     ' Each press cycles 0 -> 1 (looping scanner sound) -> 2 (mute sound) -> 0.
                     If ScannerMode = 0 Then
@@ -271,7 +271,7 @@ Public Class KnightRider
     ''' </summary>
     Private Sub SPMConversion_keydown(sender As Object, e As KeyEventArgs) Handles Me.KeyDown
         ini.Load()
-        Key = ini.GetValueKey("SPMConversion", "Keys", Keys.F5)
+        Key = ini.GetValueKey("KittSuperPursuitMode", "Keys", Keys.F5)
 
         If e.Key = Key Then
             If Player.Character.isSittingInVehicle Then
@@ -520,7 +520,7 @@ Public Class KnightRider
                 If Player.Character.CurrentVehicle.isOnAllWheels Then
                     If Player.Character.CurrentVehicle.Model = Kitt Then
                         ini.Load()
-                        Key = ini.GetValueKey("TurboBoost", "Keys", Keys.LShiftKey)
+                        Key = ini.GetValueKey("KittTurboBoost", "Keys", Keys.LShiftKey)
 
                         If e.Key = Key Then
                             AudioPlayer.Play(Sounds.KittTurboBoost, "")
@@ -540,7 +540,7 @@ Public Class KnightRider
         If Player.Character.isSittingInVehicle Then
             If Player.Character.CurrentVehicle.Model = Kitt Or Player.Character.CurrentVehicle.Model = SPM Then
                 ini.Load()
-                Key = ini.GetValueKey("Hydraulic", "SETTINGS", Keys.F10)
+                Key = ini.GetValueKey("KittHydraulic", "KEYS", Keys.F10)
 
                 If e.Key = Key Then
                     If Not Hydraulic Then
@@ -632,7 +632,7 @@ Public Class KnightRider
 
     Private Sub Weapons_KeyDown(sender As Object, e As KeyEventArgs) Handles Me.KeyDown
         ini.Load()
-        Key = ini.GetValueKey("UseWeapon", "Keys", Keys.RShiftKey)
+        Key = ini.GetValueKey("KittUseWeapon", "Keys", Keys.RShiftKey)
         If Player.Character.isInVehicle Then
             If Player.Character.CurrentVehicle.Model = Kitt Then
                 If e.Key = Key Then
@@ -736,7 +736,7 @@ Public Class KnightRider
     ''' </summary>
     Private Sub AutoCruise_KeyDown(sender As Object, e As KeyEventArgs) Handles Me.KeyDown
         ini.Load()
-        Key = ini.GetValueKey("AutoCruise", "Keys", Keys.F1)
+        Key = ini.GetValueKey("KittAutoCruise", "Keys", Keys.F1)
         If Player.Character.isSittingInVehicle Then
             If Player.Character.CurrentVehicle.Model = Kitt Then
                 If e.Key = Key Then
@@ -795,7 +795,7 @@ Public Class KnightRider
     ''' </summary>
     Private Sub Weapons_Select(sender As Object, e As KeyEventArgs) Handles Me.KeyDown
         ini.Load()
-        Key = ini.GetValueKey("SelectWeapon", "Keys", Keys.F6)
+        Key = ini.GetValueKey("KittSelectWeapon", "Keys", Keys.F6)
         If Player.Character.isInVehicle Then
             If Player.Character.CurrentVehicle.Model = Kitt Then
                 If e.Key = Key Then

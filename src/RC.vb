@@ -29,6 +29,8 @@ Public Class RC
 
         ConfFile = SettingsFile.Open("common\data\tt_settings.dat")
         ConfFile.Load()
+        TTKeys.RCMode = ConfFile.GetValueKey("RCMode", "KEYS", Keys.None)
+        TTKeys.RCcamera = ConfFile.GetValueKey("RCcamera", "KEYS", Keys.None)
 
     End Sub
     

@@ -71,6 +71,12 @@ Public Class TTMenu
         ' A one-millisecond tick lets the script run as often as the host allows.
         Interval = 1
         ConfFile.Load() ' Settings
+        TTKeys.MenuOpen = ConfFile.GetValueKey("MenuOpen", "KEYS", Keys.None)
+        My.Settings.BackGroundStyle = ConfFile.GetValueInteger("BackGroundStyle", "Settings", My.Settings.BackGroundStyle)
+        ApplyBackGroundStyle()
+        My.Settings.SpeedoType = ConfFile.GetValueInteger("SpeedoType", "SETTINGS", My.Settings.SpeedoType)
+        My.Settings.BlinkColonSound = ConfFile.GetValueInteger("BlinkColonSound", "SETTINGS", My.Settings.BlinkColonSound)
+        My.Settings.TachometerEnabled = ConfFile.GetValueInteger("TachometerEnabled", "SETTINGS", My.Settings.TachometerEnabled)
         MainMenu = New Menu("back to the future iv", Player)
         TruckMenu = New Menu("DR.E.BROWN TRUCK", Player)
         RedefKeyMenu = New Menu("REDEFINE KEYS MENU", Player)
@@ -491,7 +497,7 @@ Public Class TTMenu
                         ConfFile.SetValue("BackGroundStyle", "Settings", My.Settings.BackGroundStyle)
                         ConfFile.Save()
                         MainMenu.updateDescription("0", "  HUD Style                          < " & My.Settings.BackGroundStyle & " >")
-                    ElseIf e.Key = Keys.Right Or e.Key = Keys.NumPad2 Then
+                    ElseIf e.Key = Keys.Right Or e.Key = Keys.NumPad6 Then
 
                         My.Settings.BackGroundStyle += 1
                         If My.Settings.BackGroundStyle < 0 Then My.Settings.BackGroundStyle = 8
@@ -501,62 +507,8 @@ Public Class TTMenu
                         ConfFile.Save()
                         MainMenu.updateDescription("0", "  HUD Style                          < " & My.Settings.BackGroundStyle & " >")
                     End If
-                    ' Style 0 hides the display. For styles 1 to 8, the background flags are: 1
-                    ' none, 2 speedo, 3 speedo and empty led, 4 speedo, empty led and TC, 5 empty
-                    ' led and TC, 6 TC, 7 speedo and TC, 8 empty led.
                     If change = True Then
-                        Select Case My.Settings.BackGroundStyle
-                            Case 0
-                                My.Settings.Display = False
-                            Case 1
-                                My.Settings.DigitalSpeedoBackground = False
-                                My.Settings.EmptyLedBackground = False
-                                My.Settings.TCBackground = False
-                                My.Settings.Display = True
-                                change = False
-                            Case 2
-                                My.Settings.DigitalSpeedoBackground = True
-                                My.Settings.EmptyLedBackground = False
-                                My.Settings.TCBackground = False
-                                My.Settings.Display = True
-                                change = False
-                            Case 3
-                                My.Settings.DigitalSpeedoBackground = True
-                                My.Settings.EmptyLedBackground = True
-                                My.Settings.TCBackground = False
-                                My.Settings.Display = True
-                                change = False
-                            Case 4
-                                My.Settings.DigitalSpeedoBackground = True
-                                My.Settings.EmptyLedBackground = True
-                                My.Settings.TCBackground = True
-                                My.Settings.Display = True
-                                change = False
-                            Case 5
-                                My.Settings.DigitalSpeedoBackground = False
-                                My.Settings.EmptyLedBackground = True
-                                My.Settings.TCBackground = True
-                                My.Settings.Display = True
-                                change = False
-                            Case 6
-                                My.Settings.DigitalSpeedoBackground = False
-                                My.Settings.EmptyLedBackground = False
-                                My.Settings.TCBackground = True
-                                My.Settings.Display = True
-                                change = False
-                            Case 7
-                                My.Settings.DigitalSpeedoBackground = True
-                                My.Settings.EmptyLedBackground = False
-                                My.Settings.TCBackground = True
-                                My.Settings.Display = True
-                                change = False
-                            Case 8
-                                My.Settings.DigitalSpeedoBackground = False
-                                My.Settings.EmptyLedBackground = True
-                                My.Settings.TCBackground = False
-                                My.Settings.Display = True
-                                change = False
-                        End Select
+                        ApplyBackGroundStyle()
                     End If
 
                 Case 1
@@ -578,7 +530,7 @@ Public Class TTMenu
                     ' Left steps SpeedoType 0 to 2 to 1 to 0 (Both, then Analog, then Digital);
                     ' Right steps 0 to 1 to 2 to 0. Left here is the class field, which holds
                     ' Keys.Left.
-                    If e.Key = Left Or e.Key = Keys.NumPad6 Then
+                    If e.Key = Left Or e.Key = Keys.NumPad4 Then
                         Select Case My.Settings.SpeedoType
                             Case 0
                                 ' passo ad analog
@@ -601,7 +553,7 @@ Public Class TTMenu
                         End Select
 
 
-                    ElseIf e.Key = Right Or e.Key = Keys.NumPad4 Then
+                    ElseIf e.Key = Right Or e.Key = Keys.NumPad6 Then
                         Select Case My.Settings.SpeedoType
                             Case 0
                                 ' passo a digital
@@ -876,6 +828,55 @@ Public Class TTMenu
 
     End Sub
 #Region "Other Functions"
+        ' Style 0 hides the display. For styles 1 to 8, the background flags are: 1
+        ' none, 2 speedo, 3 speedo and empty led, 4 speedo, empty led and TC, 5 empty
+        ' led and TC, 6 TC, 7 speedo and TC, 8 empty led.
+    Public Shared Sub ApplyBackGroundStyle()
+        Select Case My.Settings.BackGroundStyle
+            Case 0
+                My.Settings.Display = False
+            Case 1
+                My.Settings.DigitalSpeedoBackground = False
+                My.Settings.EmptyLedBackground = False
+                My.Settings.TCBackground = False
+                My.Settings.Display = True
+            Case 2
+                My.Settings.DigitalSpeedoBackground = True
+                My.Settings.EmptyLedBackground = False
+                My.Settings.TCBackground = False
+                My.Settings.Display = True
+            Case 3
+                My.Settings.DigitalSpeedoBackground = True
+                My.Settings.EmptyLedBackground = True
+                My.Settings.TCBackground = False
+                My.Settings.Display = True
+            Case 4
+                My.Settings.DigitalSpeedoBackground = True
+                My.Settings.EmptyLedBackground = True
+                My.Settings.TCBackground = True
+                My.Settings.Display = True
+            Case 5
+                My.Settings.DigitalSpeedoBackground = False
+                My.Settings.EmptyLedBackground = True
+                My.Settings.TCBackground = True
+                My.Settings.Display = True
+            Case 6
+                My.Settings.DigitalSpeedoBackground = False
+                My.Settings.EmptyLedBackground = False
+                My.Settings.TCBackground = True
+                My.Settings.Display = True
+            Case 7
+                My.Settings.DigitalSpeedoBackground = True
+                My.Settings.EmptyLedBackground = False
+                My.Settings.TCBackground = True
+                My.Settings.Display = True
+            Case 8
+                My.Settings.DigitalSpeedoBackground = False
+                My.Settings.EmptyLedBackground = True
+                My.Settings.TCBackground = False
+                My.Settings.Display = True
+        End Select
+    End Sub
     ''' <summary>
     ''' Blocks the script until the model loads and the vehicle exists. There is no timeout, so a
     ''' model that never loads keeps the first loop waiting.
@@ -999,7 +1000,7 @@ Public Class TTMenu
     ''' Entries marked doNotDelete are left untouched. Otherwise the effects stop before Car2 and
     ''' then Car are deleted, and the list is shifted down.
     ''' </summary>
-    Public Sub DeleteCarSub(ByVal ind As Integer)
+    Public Shared Sub DeleteCarSub(ByVal ind As Integer)
         With DeLoreans.List(ind)
             If .doNotDelete = False Then
 
@@ -1011,7 +1012,7 @@ Public Class TTMenu
                     .Car.Delete()
                 End If
                 For xv = ind To (DeLoreans.CarCount - 1)
-                    DeLoreans.List(ind) = DeLoreans.List(ind + 1)
+                    DeLoreans.List(xv) = DeLoreans.List(xv + 1)
                 Next
                 ' The count never drops below zero, even when the list was already empty.
                 If DeLoreans.CarCount > 0 Then
@@ -1025,11 +1026,11 @@ Public Class TTMenu
         End With
     End Sub
     ''' <summary>
-    ''' The upper bound is fixed when the loop starts, while DeleteCarSub shifts entries and lowers
-    ''' CarCount on every pass.
+    ''' Deletes from the last entry down, so the shift in DeleteCarSub never moves an entry that is
+    ''' still to come.
     ''' </summary>
     Public Sub DeleteAllDeloreans()
-        For index As Integer = 0 To Deloreans.CarCount - 1
+        For index As Integer = Deloreans.CarCount - 1 To 0 Step -1
             DeleteCarSub(index)
         Next
     End Sub
@@ -1049,6 +1050,7 @@ Public Class TTMenu
                 KnightRider.ped1.Delete()
             End If
             NativeCalls.Msg("AutoCruise Active", 5000, False, False)
+            KnightRider.KittBlip = KnightRider.Knight.AttachBlip()
             KnightRider.Dest = World.GetNextPositionOnStreet(Player.Character.Position)
             Native.Function.Call("REQUEST_MODEL", New Parameter() {KnightRider.ACPedInt})
             Do
