@@ -1,7 +1,7 @@
 ' Stand-in for the game host's renderer: a frame records the DrawRectangle, DrawText and
 ' DrawSprite calls of every script, and is drawn onto an image of Game.Resolution on request.
 ' The plug-in's art is a blank placeholder, so a sprite is also outlined and labelled with the
-' last part of its texture's name (p_n_5 shows 5, p_am shows am), in its tint.
+' last part of its texture's name (p_n_5 shows 5, p_am shows am) when it is small, in its tint.
 Imports System.Drawing
 Imports System.Drawing.Drawing2D
 
@@ -101,10 +101,10 @@ Namespace GTA
 
         Private Shared Sub Paint(ByVal g As Drawing.Graphics, ByVal t As Texture, ByVal r As RectangleF, ByVal tint As Color)
             g.DrawImage(t.Image, r)
-            Using p As New Pen(Color.FromArgb(Math.Max(60, CInt(tint.A)), tint.R, tint.G, tint.B)), b As New SolidBrush(Color.FromArgb(Math.Max(60, CInt(tint.A)), tint.R, tint.G, tint.B)), f As New Drawing.Font("DejaVu Sans", Math.Max(6.0F, Math.Min(r.Height * 0.7F, 40.0F)), GraphicsUnit.Pixel)
+            Using p As New Pen(Color.FromArgb(Math.Max(60, CInt(tint.A)), tint.R, tint.G, tint.B)), b As New SolidBrush(Color.FromArgb(Math.Max(60, CInt(tint.A)), tint.R, tint.G, tint.B)), f As New Drawing.Font("DejaVu Sans", Math.Max(6.0F, Math.Min(Math.Min(r.Height * 0.7F, r.Width * 0.9F), 24.0F)), GraphicsUnit.Pixel)
                 g.DrawRectangle(p, r.X, r.Y, r.Width, r.Height)
                 Dim fmt As New StringFormat() With {.Alignment = StringAlignment.Center, .LineAlignment = StringAlignment.Center}
-                g.DrawString(t.Label, f, b, r, fmt)
+                If r.Height < 60 Then g.DrawString(t.Label, f, b, r, fmt)
             End Using
         End Sub
 
