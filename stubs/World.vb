@@ -50,6 +50,13 @@ Namespace GTA
             Return NewPed(model, position)
         End Function
 
+        ''' <summary>For a model held in an untyped variable: a name, a hash or a Model.</summary>
+        Public Shared Function CreatePed(ByVal model As Object, ByVal position As Vector3) As Ped
+            If TypeOf model Is String Then Return NewPed(CStr(model), position)
+            If TypeOf model Is Model Then Return NewPed(DirectCast(model, Model), position)
+            Return NewPed(CInt(model), position)
+        End Function
+
         Public Shared Function CreateVehicle(ByVal model As Model, ByVal position As Vector3) As Vehicle
             Dim v As New Vehicle(model, position)
             Vehicles.Add(v)
