@@ -533,7 +533,7 @@ Public Class KnightRider
     End Sub
 
     ''' <summary>
-    ''' The toggle key comes from the SETTINGS section, default F10, and is read again on every
+    ''' The toggle key is KittHydraulic in the KEYS section, default F10, read again on every
     ''' press.
     ''' </summary>
     Private Sub Hydraulic_KeyDown(sender As Object, e As KeyEventArgs) Handles Me.KeyDown

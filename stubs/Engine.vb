@@ -135,7 +135,7 @@ Namespace GTA
             For Each t As Type In plugin.GetTypes()
                 If t.IsSubclassOf(GetType(Script)) AndAlso Not t.IsAbstract Then types.Add(t)
             Next
-            types.Sort(Function(a, b) String.CompareOrdinal(a.Name, b.Name))
+            types.Sort(Function(a, b) StringComparer.OrdinalIgnoreCase.Compare(a.Name, b.Name))
             For Each t As Type In types
                 Dim r As New ScriptRunner(t.FullName)
                 Runners.Add(r)

@@ -82,7 +82,7 @@ Namespace GTA
 
         Public Sub DrawSprite(ByVal t As Texture, ByVal r As RectangleF, ByVal tint As Color)
             If t Is Nothing Then Return
-            Shown.Add("sprite " & t.Name)
+            Shown.Add(String.Format(Globalization.CultureInfo.InvariantCulture, "sprite {0} at {1:0},{2:0} size {3:0}x{4:0}", t.Name, r.X, r.Y, r.Width, r.Height))
             Ops.Add(Sub(g) Paint(g, t, r, tint))
         End Sub
 

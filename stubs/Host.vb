@@ -132,6 +132,12 @@ Namespace GameHost
                     End If
                     Engine.GameKeysDown.Remove(GameKey.EnterCar)
                     Engine.RunFrame()
+                Case "remove"
+                    Dim v As Vehicle = World.GetClosestVehicle(Hero.Position, 20)
+                    If v Is Nothing Then Throw New InvalidOperationException("no car within 20 m")
+                    v.Delete()
+                    Engine.Log("world", "the " & Describe(v) & " is gone")
+                    Engine.RunFrame()
                 Case "drive"
                     If Hero.CurrentVehicle Is Nothing Then Throw New InvalidOperationException("the player is on foot")
                     Hero.CurrentVehicle.Speed = Num(w(1))
@@ -197,7 +203,16 @@ Namespace GameHost
                     If(doors.Count = 0, "none", String.Join(", ", doors)), String.Join(" ", extras), v.Dirt, If(v.Locked <> 0, ", locked", "")))
             Next
             For Each p As Ped In World.Peds
-                If p.Alive AndAlso p IsNot Hero Then Engine.Write("  ped " & p.Model.ToString() & " at " & p.Position.ToString() & If(p.CurrentVehicle Is Nothing, "", " in " & Describe(p.CurrentVehicle)) & If(p.Shown, "", ", hidden"))
+                If Not p.Alive OrElse p Is Hero Then Continue For
+                Dim wears As New List(Of String)
+                For Each c As KeyValuePair(Of Integer, Integer) In p.Components
+                    wears.Add(CType(c.Key, PedComponent).ToString() & " " & c.Value)
+                Next
+                Engine.Write("  ped " & p.Model.ToString() & " at " & p.Position.ToString() & If(p.CurrentVehicle Is Nothing, "", " in " & Describe(p.CurrentVehicle)) &
+                             If(p.Shown, "", ", hidden") & If(wears.Count = 0, "", ", wears " & String.Join(", ", wears)))
+            Next
+            For Each c As Camera In World.Cameras
+                If c.Alive AndAlso c.Active Then Engine.Write("  camera active" & If(c.Target Is Nothing, "", ", looking at " & Describe(c.Target)))
             Next
             For Each o As GTA.Object In World.Objects
                 If o.Alive Then Engine.Write("  object " & o.ObjectModel.ToString() & If(o.AttachedTo Is Nothing, " at " & o.Position.ToString(), " on " & Describe(o.AttachedTo)) & If(o.Shown, "", ", hidden"))

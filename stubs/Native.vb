@@ -64,6 +64,8 @@ Namespace GTA.Native
         Private Shared ReadOnly Effects As New HashSet(Of Integer)
         Private Shared NextEffect As Integer = 100
         Private Shared BriefNext As Boolean
+        Private Shared Subtitle As String
+        Private Shared SubtitleUntil As Long
 
         Friend Shared ReadOnly Property ActiveEffects As Integer
             Get
@@ -130,6 +132,9 @@ Namespace GTA.Native
                         p.LeaveVehicle()
                         p.Pos = New Vector3(CSng(Num(args, 1)), CSng(Num(args, 2)), CSng(Num(args, 3)))
                     End If
+                Case "SET_CHAR_COMPONENT_VARIATION"
+                    Dim p As Ped = TryCast(Arg(args, 0), Ped)
+                    If p IsNot Nothing Then p.Components(CInt(Num(args, 1))) = CInt(Num(args, 2))
                 Case "ATTACH_OBJECT_TO_CAR"
                     Dim o As GTA.Object = TryCast(Arg(args, 0), GTA.Object)
                     If o IsNot Nothing Then o.AttachedTo = TryCast(Arg(args, 1), Vehicle)
@@ -146,8 +151,13 @@ Namespace GTA.Native
                 Case "ADD_NEXT_MESSAGE_TO_PREVIOUS_BRIEFS"
                     BriefNext = Flag(args, 0)
                 Case "PRINT_STRING_WITH_LITERAL_STRING_NOW"
-                    Engine.Log("subtitle", CStr(Arg(args, 1)))
-                    If BriefNext Then Engine.Log("brief", CStr(Arg(args, 1)))
+                    ' The same subtitle shown again while it is still on screen only stays longer.
+                    If CStr(Arg(args, 1)) <> Subtitle OrElse Engine.Now > SubtitleUntil Then
+                        Engine.Log("subtitle", CStr(Arg(args, 1)))
+                        If BriefNext Then Engine.Log("brief", CStr(Arg(args, 1)))
+                    End If
+                    Subtitle = CStr(Arg(args, 1))
+                    SubtitleUntil = Engine.Now + CInt(Num(args, 2))
                 Case "ADD_TO_PREVIOUS_BRIEF"
                     Engine.Log("brief", CStr(Arg(args, 0)))
                 Case Else

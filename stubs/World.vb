@@ -105,6 +105,8 @@ Namespace GTA
                     End If
                 ElseIf v.Velocity <> 0 Then
                     v.Pos = v.Pos + Rotate(New Vector3(0, v.Velocity * ms / 1000.0F, 0), v.Head)
+                    ' A car with nobody at the wheel rolls to a stop.
+                    If v.isSeatFree(VehicleSeat.Driver) Then v.Velocity = Math.Sign(v.Velocity) * Math.Max(0, Math.Abs(v.Velocity) - 10.0F * ms / 1000.0F)
                 End If
             Next
             Dim hero As Ped = ThePlayer.Character

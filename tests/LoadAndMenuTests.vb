@@ -1,25 +1,39 @@
+
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 Public Class LoadAndMenuTests
     <Fact>
-    Public Sub EveryScriptIsCreatedWithoutErrorAndTheSavedKeysAreInForce()
+    Public Sub EveryScriptIsCreatedAndTheSavedSettingsAreInForceFromTheFirstFrame()
+        Dim folder As String
         Using game As New GameRun()
+            folder = game.Folder
             Dim shown As String = game.Play("state")
-            For Each name As String In {"Main", "Hover", "Truck", "TCs", "TTMenu", "TimeTravel", "KnightRider", "Fuel", "RC"}
-                Assert.Contains("created TimeTravel." & name & vbLf, shown.Replace(vbCr, ""))
+            For Each name As String In {"AudioPlayer", "CarStructure", "ChangeSize", "DeloreanControl", "EngineState", "Fuel", "Hover", "KnightRider", "Main",
+                                        "NativeCalls", "RC", "TCs", "TimeTravel", "Trainer", "Truck", "TTKeys", "TTMenu"}
+                Assert.Contains("created TimeTravel." & name & vbLf, shown)
             Next
             Assert.DoesNotContain("error", shown)
-            Assert.Contains("text back to the future iv", game.Play("press F9" & vbLf & "screen"))
+        End Using
+        Dim file As String = IO.Path.Combine(folder, "common", "data", "tt_settings.dat")
+        IO.File.WriteAllText(file, IO.File.ReadAllText(file).Replace("MenuOpen=F9", "MenuOpen=F11").Replace("BackGroundStyle=4", "BackGroundStyle=6").Replace("Size=400", "Size=300"))
+        Using game As New GameRun(folder)
+            Dim shown As String = game.Play("press F11", "screen")
+            Assert.Contains("HUD Style                          < 6 >", shown)
+            Assert.Contains("< 300 >", shown)
+            Assert.DoesNotContain("error", shown)
         End Using
     End Sub
 
     <Fact>
-    Public Sub TheMainMenuOpensMovesWithItsHelpTextAndCloses()
+    Public Sub TheMainMenuOpensMovesWrapsSkipsTheMissingRowsAndCloses()
         Using game As New GameRun()
-            Dim shown As String = game.Play("press F9" & vbLf & "press Down" & vbLf & "press Down" & vbLf & "screen")
-            Assert.Contains("text Change speedometer's style.", shown)
+            Assert.Contains("Choose the HUD style inside / the time machine.", game.Play("press F9", "press Right", "screen"))
             Assert.Contains("no control", game.Play("state"))
-            shown = game.Play("press F9" & vbLf & "screen" & vbLf & "state")
+            Assert.Contains("text Delete Doc's Truck saved.", game.Play("press Up", "screen"))
+            Assert.Contains("text Choose the HUD style inside", game.Play("press NumPad2", "screen"))
+            Assert.Contains("text Save current vehicle. / Must be a BTTF IV vehicle.", game.Play(Press("Down", "Down", "Down", "Down", "Down", "Down", "Down"), "screen"))
+            Assert.Contains("text Redefine all the mod's keys.", game.Play("press NumPad8", "screen"))
+            Dim shown As String = game.Play("press F9", "screen", "state")
             Assert.DoesNotContain("back to the future iv", shown)
             Assert.DoesNotContain("no control", shown)
         End Using
