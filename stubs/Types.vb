@@ -108,6 +108,8 @@ Namespace GTA
     Public Structure Model
         Private ReadOnly ModelHash As Integer
         Private Shared ReadOnly Names As New Dictionary(Of Integer, String)
+        ''' <summary>The names of the game's models that the plug-in names only by their hash.</summary>
+        Private Shared ReadOnly GameModels As String() = {"DELNOR", "DELONE", "DELTWO", "DELTHR", "DELRRO", "DELHOV", "DELCUSDMC", "DELCUSTHR", "DELCUSRRO", "Marty1985"}
         Public Sub New(ByVal hash As Integer)
             ModelHash = hash
         End Sub
@@ -135,6 +137,7 @@ Namespace GTA
         End Function
         Friend Shared Function ModelName(ByVal hash As Integer) As String
             SyncLock Names
+                If Not Names.ContainsKey(hash) Then Array.ForEach(GameModels, Sub(n) HashOf(n))
                 If Names.ContainsKey(hash) Then Return Names(hash)
             End SyncLock
             Return hash.ToString()
