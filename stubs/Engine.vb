@@ -19,6 +19,7 @@ Namespace GTA
         Friend Shared Echo As Boolean
         Friend Shared LastFrame As New Graphics()
         Private Shared ReadOnly ErrorsSeen As New Dictionary(Of String, Integer)
+        Private Shared ReadOnly Commands As New List(Of KeyValuePair(Of ScriptRunner, Action))
 
         <DllImport("winmm.dll")>
         Private Shared Function winmm_drain(ByVal out As StringBuilder, ByVal size As Integer) As Integer
@@ -77,13 +78,33 @@ Namespace GTA
             End If
         End Sub
 
+        ''' <summary>The command waits until the sender's event has run, then runs as an event of the
+        ''' script whose GUID bound it, on that script's own thread.</summary>
         Friend Shared Sub SendCommand(ByVal sender As Script, ByVal target As Guid, ByVal command As String, ByVal args As Object())
             For Each r As ScriptRunner In Runners
                 If r.Script IsNot Nothing AndAlso r.Script.GUID = target AndAlso r.Script.Commands.ContainsKey(command) Then
-                    r.Script.Commands(command).Invoke(sender, args)
+                    Dim handler As ScriptCommandDelegate = r.Script.Commands(command)
+                    Commands.Add(New KeyValuePair(Of ScriptRunner, Action)(r, Sub() handler(sender, args)))
                     Return
                 End If
             Next
+        End Sub
+
+        ''' <summary>Runs a job of the script, then the script commands sent meanwhile; a command for a
+        ''' script that is waiting stays queued until it can run.</summary>
+        Private Shared Sub RunOn(ByVal r As ScriptRunner, ByVal job As Action)
+            r.Run(job)
+            DrainCommands()
+        End Sub
+
+        Private Shared Sub DrainCommands()
+            Dim kept As New List(Of KeyValuePair(Of ScriptRunner, Action))
+            Do While Commands.Count > 0
+                Dim c As KeyValuePair(Of ScriptRunner, Action) = Commands(0)
+                Commands.RemoveAt(0)
+                If c.Key.Waiting Then kept.Add(c) Else c.Key.Run(c.Value)
+            Loop
+            Commands.AddRange(kept)
         End Sub
 
         Friend Shared Sub RunFrames(ByVal count As Integer)
@@ -97,11 +118,12 @@ Namespace GTA
             World.Advance(FrameMs)
             For Each r As ScriptRunner In Runners.ToArray()
                 r.ResumeIfDue()
+                DrainCommands()
             Next
             For Each k As Keys In Pressed.ToArray()
                 For Each r As ScriptRunner In Runners.ToArray()
                     Dim s As Script = r.Script
-                    If s IsNot Nothing Then r.Run(Sub() s.RaiseKeyDown(k))
+                    If s IsNot Nothing Then RunOn(r, Sub() s.RaiseKeyDown(k))
                 Next
             Next
             Pressed.Clear()
@@ -110,16 +132,16 @@ Namespace GTA
                 If s Is Nothing Then Continue For
                 If Now - s.LastTick >= s.Interval AndAlso Not r.Waiting Then
                     s.LastTick = Now
-                    r.Run(AddressOf s.RaiseTick)
+                    RunOn(r, AddressOf s.RaiseTick)
                 End If
                 For Each t As Timer In r.Timers.ToArray()
-                    If t.IsDue() AndAlso Not r.Waiting Then r.Run(AddressOf t.Fire)
+                    If t.IsDue() AndAlso Not r.Waiting Then RunOn(r, AddressOf t.Fire)
                 Next
             Next
             Dim frame As New Graphics()
             For Each r As ScriptRunner In Runners.ToArray()
                 Dim s As Script = r.Script
-                If s IsNot Nothing Then r.Run(Sub() s.RaisePerFrameDrawing(frame))
+                If s IsNot Nothing Then RunOn(r, Sub() s.RaisePerFrameDrawing(frame))
             Next
             LastFrame = frame
             For Each k As Keys In Released
