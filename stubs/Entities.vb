@@ -75,6 +75,8 @@ Namespace GTA
         Friend DriveTarget As Vector3?
         Friend DriveSpeed As Single
         Friend AttachedTo As Vehicle
+        Friend Lift As Single
+        Friend GroundZ As Single
 
         Friend Sub New(ByVal m As Model, ByVal p As Vector3)
             VehicleModel = m
@@ -235,11 +237,14 @@ Namespace GTA
         End Function
         Public Sub MakeProofTo(ByVal bullets As Boolean, ByVal fire As Boolean, ByVal explosions As Boolean, ByVal collisions As Boolean, ByVal melee As Boolean)
         End Sub
+        ''' <summary>An upward force makes the car hop and fall back; a sideways one is taken as speed.</summary>
         Public Sub ApplyForce(ByVal force As Vector3)
             Velocity += force.Y
+            If force.Z > 0 AndAlso Lift = 0 Then GroundZ = Pos.Z
+            Lift += force.Z
         End Sub
         Public Sub ApplyForce(ByVal force As Vector3, ByVal rotation As Vector3)
-            Velocity += force.Y
+            ApplyForce(force)
         End Sub
         Public Function AttachBlip() As Blip
             Dim b As New Blip(Me)

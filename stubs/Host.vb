@@ -146,6 +146,9 @@ Namespace GameHost
                     Dim t As TimeSpan = TimeSpan.Parse(w(1), CultureInfo.InvariantCulture)
                     World.DayTimeMs = t.TotalMilliseconds
                     Engine.RunFrame()
+                Case "wanted"
+                    World.ThePlayer.WantedLevel = CInt(Num(w(1)))
+                    Engine.RunFrame()
                 Case "waypoint"
                     If w(1).ToLowerInvariant() = "off" Then
                         World.Waypoint = Nothing

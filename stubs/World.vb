@@ -90,6 +90,14 @@ Namespace GTA
             DayTimeMs = (DayTimeMs + ms * 30.0) Mod (24 * 3600000.0)
             For Each v As Vehicle In Vehicles.ToArray()
                 If Not v.Alive OrElse v.Frozen Then Continue For
+                If v.Lift <> 0 Then
+                    v.Pos.Z += v.Lift * ms / 1000.0F
+                    v.Lift -= 9.8F * ms / 1000.0F
+                    If v.Pos.Z <= v.GroundZ Then
+                        v.Pos.Z = v.GroundZ
+                        v.Lift = 0
+                    End If
+                End If
                 If v.DriveTarget.HasValue Then
                     Dim target As Vector3 = v.DriveTarget.Value
                     Dim dist As Single = v.Pos.DistanceTo(target)
