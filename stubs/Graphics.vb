@@ -104,7 +104,7 @@ Namespace GTA
             Using p As New Pen(Color.FromArgb(Math.Max(60, CInt(tint.A)), tint.R, tint.G, tint.B)), b As New SolidBrush(Color.FromArgb(Math.Max(60, CInt(tint.A)), tint.R, tint.G, tint.B)), f As New Drawing.Font("DejaVu Sans", Math.Max(6.0F, Math.Min(Math.Min(r.Height * 0.7F, r.Width * 0.9F), 24.0F)), GraphicsUnit.Pixel)
                 g.DrawRectangle(p, r.X, r.Y, r.Width, r.Height)
                 Dim fmt As New StringFormat() With {.Alignment = StringAlignment.Center, .LineAlignment = StringAlignment.Center}
-                If r.Height < 60 Then g.DrawString(t.Label, f, b, r, fmt)
+                If r.Height < 80 Then g.DrawString(t.Label, f, b, r, fmt)
             End Using
         End Sub
 
