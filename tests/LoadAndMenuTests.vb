@@ -15,11 +15,13 @@ Public Class LoadAndMenuTests
             Assert.DoesNotContain("error", shown)
         End Using
         Dim file As String = IO.Path.Combine(folder, "common", "data", "tt_settings.dat")
-        IO.File.WriteAllText(file, IO.File.ReadAllText(file).Replace("MenuOpen=F9", "MenuOpen=F11").Replace("BackGroundStyle=4", "BackGroundStyle=6").Replace("Size=400", "Size=300"))
+        IO.File.WriteAllText(file, IO.File.ReadAllText(file).Replace("MenuOpen=F9", "MenuOpen=F11").Replace("BackGroundStyle=4", "BackGroundStyle=6").Replace("Size=400", "Size=300") _
+            .Replace("CurMonth=10", "CurMonth=11").Replace("CurDay=26", "CurDay=5").Replace("CurYear=1985", "CurYear=1955"))
         Using game As New GameRun(folder)
             Dim shown As String = game.Play("press F11", "screen")
             Assert.Contains("HUD Style                          < 6 >", shown)
             Assert.Contains("< 300 >", shown)
+            Assert.Contains("text NOV 5 1955", shown)
             Assert.DoesNotContain("error", shown)
         End Using
     End Sub
