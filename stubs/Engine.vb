@@ -1,8 +1,5 @@
 ' Stand-in for the game host: its clock, the frame loop that fires every script's events, the
 ' routing of script commands, and what the player sees and hears, printed as lines.
-Imports System.Runtime.InteropServices
-Imports System.Text
-Imports System.Windows.Forms
 
 Namespace GTA
 

@@ -2,8 +2,6 @@
 ' DrawSprite calls of every script, and is drawn onto an image of Game.Resolution on request.
 ' The plug-in's art is a blank placeholder, so a sprite is also outlined and labelled with the
 ' last part of its texture's name (p_n_5 shows 5, p_am shows am) when it is small, in its tint.
-Imports System.Drawing
-Imports System.Drawing.Drawing2D
 
 Namespace GTA
 

@@ -1,8 +1,5 @@
 ' Stand-in for the game host: it loads the plug-in from a game folder and plays a plain-text file
 ' of player input, one action a line, printing what the player sees and hears.
-Imports System.Globalization
-Imports System.Text
-Imports System.Windows.Forms
 Imports GTA
 
 Namespace GameHost
@@ -165,6 +162,13 @@ Namespace GameHost
                     Next
                 Case "state"
                     PrintState()
+                Case "natives"
+                    SyncLock GTA.Native.Natives.Recorded
+                        For Each n As String In GTA.Native.Natives.Recorded
+                            Engine.Write("  native: " & n)
+                        Next
+                        GTA.Native.Natives.Recorded.Clear()
+                    End SyncLock
                 Case "call"
                     Dim parts As String() = w(1).Split("."c)
                     For Each r As ScriptRunner In Engine.Runners

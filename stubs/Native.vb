@@ -1,7 +1,6 @@
 ' Stand-in for the game host: GTA.Native, the named game functions. Those whose answer or effect
 ' the plug-in relies on act on the stand-in's world; any other is recorded with its arguments
 ' and answers the default of the type asked for.
-Imports System.Globalization
 
 Namespace GTA.Native
 

@@ -1,8 +1,6 @@
 ' Stand-in for the game host's script hook: the Script base class, GTA.Timer, the event
 ' arguments, and the scheduler that runs each script on a thread of its own, one at a time,
 ' so that Game.WaitInCurrentScript suspends only the calling script while the game goes on.
-Imports System.Threading
-Imports System.Windows.Forms
 
 Namespace GTA
 

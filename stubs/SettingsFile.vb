@@ -1,7 +1,6 @@
 ' Stand-in for the game host's settings file: an INI file ([Section], Key=Value) in the game
 ' folder. Sections and keys are case-insensitive, keys are read and written by their names, and
 ' every script that opens the same file shares one copy of it. Load re-reads it, Save writes it.
-Imports System.Windows.Forms
 
 Namespace GTA
 

@@ -1,5 +1,4 @@
 ' Stand-in for the game host: the world (its things, the clock, movement) and the Game class.
-Imports System.Windows.Forms
 
 Namespace GTA
 
