@@ -34,14 +34,13 @@ Namespace GTA
     End Class
 
     Public Class Graphics
-        Private FontScale As FontScaling
         Friend ReadOnly Ops As New List(Of Action(Of Drawing.Graphics))
         ''' <summary>What the frame shows, one line a call: texts and sprites, for the play file's "screen".</summary>
         Friend ReadOnly Shown As New List(Of String)
 
+        ''' <summary>Both scalings are taken as pixels here.</summary>
         Public WriteOnly Property Scaling As FontScaling
             Set(ByVal value As FontScaling)
-                FontScale = value
             End Set
         End Property
 

@@ -194,7 +194,7 @@ Namespace GameHost
             Engine.Write(String.Format("state at {0:00}:{1:00}, game time {2} ms, wanted level {3}", t.Hours, t.Minutes, Engine.Now, World.ThePlayer.WantedLevel))
             Dim car As Vehicle = Hero.CurrentVehicle
             Engine.Write("  player: at " & Hero.Position.ToString() & If(car Is Nothing, ", on foot", ", in " & Describe(car)) &
-                         If(World.ThePlayer.Control, "", ", no control") & If(Hero.Shown, "", ", hidden") & ", health " & Hero.Life)
+                         If(World.ThePlayer.Control, "", ", no control") & If(Hero.Shown, "", ", hidden") & If(Hero.Frozen, ", frozen", "") & ", health " & Hero.Life)
             For Each v As Vehicle In World.Vehicles
                 If Not v.Alive Then Continue For
                 Dim doors As New List(Of String)
@@ -207,7 +207,7 @@ Namespace GameHost
                 Next
                 Engine.Write(String.Format(CultureInfo.InvariantCulture, "  car {0} at {1} heading {2:0} speed {3:0.0} engine {4}, {5}{6}, doors open: {7}, extras: {8}, dirt {9:0.00}{10}",
                     Describe(v), v.Position, v.Heading, v.Speed, If(v.Engine, "on", "off"), If(v.Shown, "visible", "hidden"), If(v.Frozen, ", frozen", ""),
-                    If(doors.Count = 0, "none", String.Join(", ", doors)), String.Join(" ", extras), v.Dirt, If(v.Locked <> 0, ", locked", "")))
+                    If(doors.Count = 0, "none", String.Join(", ", doors)), String.Join(" ", extras), v.Dirt, If(v.Locked <> 0, ", locked", "") & If(v.Collision, "", ", no collision") & If(v.AttachedTo Is Nothing, "", ", attached to " & Describe(v.AttachedTo))))
             Next
             For Each p As Ped In World.Peds
                 If Not p.Alive OrElse p Is Hero Then Continue For
