@@ -366,6 +366,7 @@ Namespace GTA
         Friend Pos As Vector3
         Friend Head As Single
         Friend InCar As Vehicle
+        Friend Seated As Boolean ' False while in the car getting in or out
         Friend Shown As Boolean = True
         Friend Frozen As Boolean
         Friend Life As Integer = 100
@@ -471,10 +472,10 @@ Namespace GTA
             End Set
         End Property
         Public Function isSittingInVehicle() As Boolean
-            Return CurrentVehicle IsNot Nothing
+            Return Seated AndAlso CurrentVehicle IsNot Nothing
         End Function
         Public Function isSittingInVehicle(ByVal v As Vehicle) As Boolean
-            Return v IsNot Nothing AndAlso CurrentVehicle Is v
+            Return Seated AndAlso v IsNot Nothing AndAlso CurrentVehicle Is v
         End Function
         Public Function isInVehicle() As Boolean
             Return CurrentVehicle IsNot Nothing
@@ -489,6 +490,7 @@ Namespace GTA
             If other IsNot Nothing Then other.LeaveVehicle()
             v.Seats(seat) = Me
             InCar = v
+            Seated = True
             Entering = Nothing
         End Sub
         Public Function GetOffsetPosition(ByVal offset As Vector3) As Vector3

@@ -121,11 +121,14 @@ Namespace GameHost
                     Engine.GameKeysDown.Add(GameKey.EnterCar)
                     Engine.RunFrames(4)
                     If Hero.CurrentVehicle Is v Then
-                        Hero.LeaveVehicle()
+                        ' In the car, no longer sitting, while the door opens and closes; then on foot.
+                        Hero.Seated = False
                         v.Doors(0).Open()
                         Engine.RunFrames(10)
                         v.Doors(0).Close()
                         Hero.PlayAnim("veh@low", "d_close_out_ds", 500)
+                        Engine.RunFrames(4)
+                        Hero.LeaveVehicle()
                     End If
                     Engine.GameKeysDown.Remove(GameKey.EnterCar)
                     Engine.RunFrame()

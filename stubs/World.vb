@@ -119,10 +119,17 @@ Namespace GTA
             Dim hero As Ped = ThePlayer.Character
             If hero.Entering IsNot Nothing Then
                 hero.EnterFramesLeft -= 1
-                If hero.EnterFramesLeft = 10 Then hero.Entering.Doors(0).Open()
-                If hero.EnterFramesLeft <= 0 Then
-                    Dim car As Vehicle = hero.Entering
+                Dim car As Vehicle = hero.Entering
+                If hero.EnterFramesLeft = 10 Then
+                    ' In the car, not yet sitting, while the door opens and closes.
+                    car.Doors(0).Open()
                     hero.WarpIntoVehicle(car, VehicleSeat.Driver)
+                    hero.Seated = False
+                    hero.Entering = car
+                End If
+                If hero.EnterFramesLeft <= 0 Then
+                    hero.Seated = True
+                    hero.Entering = Nothing
                     car.Doors(0).Close()
                     hero.PlayAnim("veh@low", "d_close_in_ds", 500)
                 End If

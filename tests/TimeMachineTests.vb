@@ -75,7 +75,8 @@ Public Class TimeMachineTests
     <Fact>
     Public Sub OpeningAndClosingARegisteredCarsDoorsSounds()
         Using game As New GameRun()
-            Dim shown As String = game.Play(InTimeMachine("DELTWO"), "exit")
+            Assert.Contains("sound: play general\delorean\doorclose.wav", game.Play(InTimeMachine("DELTWO")))
+            Dim shown As String = game.Play("exit")
             Assert.Contains("sound: play general\delorean\dooropen.wav", shown)
             Assert.Contains("sound: play general\delorean\doorclose.wav", shown)
         End Using
