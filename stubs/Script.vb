@@ -194,7 +194,7 @@ Namespace GTA
                 ToScript.Wait()
                 Try
                     Job()
-                Catch ex As Exception
+                Catch ex As Exception When Not TypeOf ex Is ThreadAbortException ' the run ends: no fault of the script
                     Engine.ReportError(Name, ex)
                 End Try
                 Job = Nothing
