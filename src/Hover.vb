@@ -30,6 +30,17 @@ Public Class Hover
         TTKeys.HoverMode = NewKey
     End Sub
 
+    ''' <summary>
+    ''' While the player sits in a DELHOV, RPM is the needle's angle from the engine's RPM, turned
+    ''' as Trainer turns it for the other models.
+    ''' </summary>
+    Private Sub Hover_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Tick
+        If Player.Character.isSittingInVehicle AndAlso Player.Character.CurrentVehicle.Model = My.Settings.DELHOV Then
+            Dim EngineRPM As Double = EngineState.GetEngineRPM(Player.Character.CurrentVehicle)
+            RPM = EngineRPM * (Math.PI * (1.3F * EngineRPM))
+        End If
+    End Sub
+
     Private Sub HoverMode_KeyDown(ByVal sender As Object, ByVal e As GTA.KeyEventArgs) Handles Me.KeyDown
         If e.Key = TTKeys.HoverMode AndAlso CarStructure.DeLoreans.CarCount > 0 Then
             With CarStructure.DeLoreans.List(CarStructure.DeLoreans.ActiveCar)

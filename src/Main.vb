@@ -57,12 +57,13 @@ Public Class Main
     End Sub
 
     ''' <summary>
-    ''' Adds the car as the last entry and makes it the active car. Its arrays are sized for the
-    ''' highest index the effects use, and its time circuits start at their own default.
+    ''' Adds the car as the last entry, made afresh, and makes it the active car. Its arrays are
+    ''' sized for the highest index the effects use, and its time circuits start at their own default.
     ''' </summary>
-    Private Shared Function AddCar(ByVal Veh As Vehicle) As Integer
+    Public Shared Function AddCar(ByVal Veh As Vehicle) As Integer
         With CarStructure.DeLoreans
             ReDim Preserve .List(.CarCount + 1)
+            .List(.CarCount) = New CarStructure.CarProp()
             With .List(.CarCount)
                 .Car = Veh
                 .Model = Veh.Model

@@ -51,12 +51,20 @@ Public Class TimeMachineTests
     End Sub
 
     <Fact>
-    Public Sub TheHoverCarsTachometerNeedleStandsAtHoverRpm()
+    Public Sub TheHoverCarsTachometerNeedleTurnsWithTheEngineAsTheOthersDo()
         Using game As New GameRun()
-            ' Elsewhere the needle turns by 1.3 * pi * RPM squared; in the DELHOV it stands at Hover.RPM.
-            Dim angle As String = Text.RegularExpressions.Regex.Match(game.Play(InTimeMachine("DELTWO"), "drive 10", "wait 500", "screen"), "dmc_mph_needle.png turned ([0-9.]+)").Groups(1).Value
-            Dim rpm As Double = Math.Sqrt(Double.Parse(angle, Globalization.CultureInfo.InvariantCulture) / (1.3 * Math.PI))
-            Assert.Contains("dmc_mph_needle.png turned " & rpm.ToString("0.00", Globalization.CultureInfo.InvariantCulture), game.Play("exit", "wait 500", "walk 20 0 0", InTimeMachine("DELHOV"), "screen"))
+            ' 1.3 * pi * RPM squared: 0.83 at speed 10 (RPM 0.45), 3.69 at speed 30 (RPM 0.95); the speed needle shows 0.45 and 2.79.
+            Dim shown As String = game.Play(InTimeMachine("DELHOV"), "drive 10", "wait 500", "screen", "drive 30", "wait 500", "screen")
+            Assert.Contains("dmc_mph_needle.png turned 0.83", shown)
+            Assert.Contains("dmc_mph_needle.png turned 3.69", shown)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ACarRegisteredAfterAnUnregisteredOneRanStartsAfresh()
+        Using game As New GameRun()
+            Dim shown As String = game.Play("car DELTWO 0 5", "enter", "wait 2000", "drive 10", "exit", "walk 30 0 0", InTimeMachine("DELTWO"), "wait 1000", "state")
+            Assert.Matches("DELTWO#\d+ at \(30\.00, 5\.00, 0\.00\) [^\n]+ engine on", shown)
         End Using
     End Sub
 
