@@ -64,7 +64,7 @@ Public Class Hover
     ''' Turns the car's hover state over. Hovering makes the four parts that ShowCar shows and
     ''' hides and attaches them to the car; landing deletes them.
     ''' </summary>
-    Private Shared Sub SwitchHover(ByVal ind As Integer)
+    Public Shared Sub SwitchHover(ByVal ind As Integer)
         With CarStructure.DeLoreans.List(ind)
             If .Hover Then
                 .StrutsLeft.Delete()

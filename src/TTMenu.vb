@@ -635,6 +635,7 @@ Public Class TTMenu
                     If e.Key = Keys.Enter Then
                         If Player.Character.isSittingInVehicle Then
                             If CarStructure.isTimeMachine(Player.Character.CurrentVehicle) Then
+                                If CarStructure.isInDeloreans(Player.Character.CurrentVehicle) = -1 Then Main.AddCar(Player.Character.CurrentVehicle)
                                 Main.SingleSaveDel(CarStructure.DeLoreans.ActiveCar)
                                 Exit Select
                             ElseIf Exists(DeLoreans.Truck.Veh) AndAlso Player.Character.CurrentVehicle = DeLoreans.Truck.Veh Then
@@ -997,12 +998,13 @@ Public Class TTMenu
 
     End Sub
     ''' <summary>
-    ''' Entries marked doNotDelete are left untouched. Otherwise the effects stop before Car2 and
-    ''' then Car are deleted, and the list is shifted down.
+    ''' Entries marked doNotDelete are left untouched. Otherwise the hover parts go, the effects
+    ''' stop before Car2 and then Car are deleted, and the list is shifted down.
     ''' </summary>
     Public Shared Sub DeleteCarSub(ByVal ind As Integer)
         With DeLoreans.List(ind)
             If .doNotDelete = False Then
+                If .Hover Then Hover.SwitchHover(ind)
 
                 If Exists(.Car) Then
                     TimeTravel.StopAllFx(ind)
@@ -1018,9 +1020,12 @@ Public Class TTMenu
                 If DeLoreans.CarCount > 0 Then
                     DeLoreans.CarCount -= 1
                 End If
-                ' If the removed entry was the active car, ActiveCar falls back to 0.
+                ' If the removed entry was the active car, ActiveCar falls back to 0; a later
+                ' active car moves down with its entry.
                 If DeLoreans.ActiveCar = ind Then
                     DeLoreans.ActiveCar = 0
+                ElseIf DeLoreans.ActiveCar > ind Then
+                    DeLoreans.ActiveCar -= 1
                 End If
             End If
         End With

@@ -35,6 +35,16 @@ Public Class RemoteControlTests
     End Sub
 
     <Fact>
+    Public Sub TheActiveCarStaysActiveWhenAnEarlierCarLeavesTheRegistry()
+        Using game As New GameRun()
+            Dim shown As String = game.Play("car DELTWO 0 5", "walk car -0.05 -2.4 0.55", "press F", "walk 30 0 0", "car DELTHR 0 5", "walk car -0.05 -2.4 0.55", "press F",
+                                            "walk 0 0 0", "remove", "wait 500", "walk 30 0 0", "press R", "wait 1000", "state")
+            Assert.Contains("in DELTHR#", shown)
+            Assert.DoesNotContain("error", shown)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub TheRemoteTripsDestinationShowsItsMonthByName()
         Using game As New GameRun()
             Dim shown As String = game.Play(ReadyForRemoteControl("011520150600"), "press R", "wait 500", "drive 40", "wait 6000")

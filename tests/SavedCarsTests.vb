@@ -19,6 +19,17 @@ Public Class SavedCarsTests
     End Sub
 
     <Fact>
+    Public Sub SavingATimeMachineNotYetRegisteredSavesTheCarThePlayerSitsIn()
+        Using game As New GameRun()
+            Dim shown As String = game.Play("car DELTHR 0 5", "walk car -0.05 -2.4 0.55", "press F", "walk 30 0 0", "car DELTWO 0 5", "enter", "wait 500",
+                                            "press F9", Press("Down", "Down", "Down", "Down", "Down", "Down", "Down", "Enter"))
+            Assert.Contains("subtitle: Delorean saved", shown)
+            Assert.DoesNotContain("error", shown)
+            Assert.Contains("X=30", game.Saved("tt_savedcars.dat"))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub SavingOnFootIsRefused()
         Using game As New GameRun()
             Assert.Contains("subtitle: You must sit on a BTTF IV vehicle.", game.Play("press F9", Press("Down", "Down", "Down", "Down", "Down", "Down", "Down", "Enter")))

@@ -29,11 +29,12 @@ Public Class SpawnAndDeleteTests
     <Fact>
     Public Sub DeleteDeloreansDeletesEveryRegisteredCar()
         Using game As New GameRun()
-            game.Play("car DELONE 0 5", "walk car -0.05 -2.4 0.55", "press F", "walk 20 0 0", "car DELTWO 0 5", "walk car -0.05 -2.4 0.55", "press F",
+            game.Play("car DELONE 0 5", "walk car -0.05 -2.4 0.55", "press F", "walk 20 0 0", InTimeMachine("DELTWO"), "press H", "wait 500", "exit",
                       "walk 40 0 0", "car DELHOV 0 5", "walk car -0.05 -2.4 0.55", "press F")
             Dim shown As String = game.Play("press F9", Press("Up", "Up", "Up", "Up", "Up", "Enter"), "state")
             Assert.Contains("subtitle: Delorean successfully deleted", shown)
             Assert.DoesNotContain("  car ", shown)
+            Assert.DoesNotContain("object", shown)
         End Using
     End Sub
 
