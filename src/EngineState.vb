@@ -215,6 +215,7 @@ Public Class EngineState
                 EngineSwitchedOFFManually = False
                 SetEngineON(Car, True)
                 CarStructure.DeLoreans.List(CarStructure.DeLoreans.ActiveCar).isEngineRunning = True
+                GetInSwitchOn = False
                 Game.WaitInCurrentScript(100)
                 AudioPlayer.StopAudio(Sounds.DelStarting)
                 AudioPlayer.StopAudio(Sounds.DelStop)

@@ -29,7 +29,8 @@ Public Class TimeMachineTests
             shown = game.Play("exit", "wait 1000", "state")
             Assert.Contains("sound: play general\delorean\engine\delstop.wav", shown)
             Assert.Contains("engine off", shown)
-            shown = game.Play("enter", "wait 2000", "drive 10", "exit", "wait 1000", "state")
+            Assert.Contains("engine off", game.Play("enter", "wait 2000", "call EngineState.ManualEngineSwitch", "wait 2000", "state"))
+            shown = game.Play("call EngineState.ManualEngineSwitch", "wait 1000", "drive 10", "exit", "wait 1000", "state")
             Assert.DoesNotContain("play general\delorean\engine\delstop.wav", shown)
             Assert.Contains("engine on", shown)
         End Using
