@@ -62,10 +62,9 @@ Public Class RC
 
     Public Sub StartRC(ByVal sender As Object, ByVal e As GTA.KeyEventArgs) Handles Me.KeyDown
         If e.Key = TTKeys.RCMode Then
-            ' The key does nothing within 2 units of PlutoCase or when no car exists.
+            ' The key does nothing within 2 units of PlutoCase. With no car registered, it
+            ' registers the time machine standing nearest, if any.
             If Exists(Truck.PlutoCase) AndAlso Player.Character.Position.DistanceTo(Truck.PlutoCase.Position) < 2 Then
-                Exit Sub
-            ElseIf DeLoreans.CarCount <= 0 Then
                 Exit Sub
             End If
             With DeLoreans.List(DeLoreans.ActiveCar)
@@ -82,6 +81,7 @@ Public Class RC
                     DeLoreans.OnRC = True
                     .CharPos = Player.Character.Position
                     .CharPos.Z -= 1
+                    If Exists(.CharCam) Then .CharCam.Delete()
                     .CharCam = New Camera
                     .CharCam.Position = Player.Character.GetOffsetPosition(New Vector3(0, -2.5, 1.5))
                     Native.Function.Call("REQUEST_MODEL", My.Settings.Marty1985)

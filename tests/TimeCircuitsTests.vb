@@ -1,9 +1,12 @@
 Public Class TimeCircuitsTests
     <Fact>
-    Public Sub TheRefuelKeyNearAnUnregisteredTimeMachineRegistersIt()
+    Public Sub TheRefuelOrRemoteKeyNearAnUnregisteredTimeMachineRegistersIt()
         Using game As New GameRun()
             Assert.DoesNotContain("input_on", game.Play("car DELTWO 0 5", "enter", "wait 2000", "press Add"))
             Assert.Contains("sound: play general\tcs\input_on.wav", game.Play("exit", "walk car -0.05 -2.4 0.55", "press F", "enter", "wait 2000", "press Add"))
+        End Using
+        Using game As New GameRun()
+            Assert.Contains("sound: play general\tcs\input_on.wav", game.Play("car DELTWO 0 5", "walk car 0 -3 0", "press R", "enter", "wait 2000", "press Add"))
         End Using
     End Sub
 
