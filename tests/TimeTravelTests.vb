@@ -22,6 +22,11 @@ Public Class TimeTravelTests
             Assert.Contains("CurMonth=11" & vbLf, saved)
             Assert.Contains("CurYear=1955" & vbLf, saved)
         End Using
+        Using game As New GameRun()
+            Dim shown As String = game.Play(Fuelled, Enter("110519550000"), "drive 40", "wait 13000", "state")
+            Assert.DoesNotContain("error in script", shown)
+            Assert.Contains("state at 23:59", shown)
+        End Using
     End Sub
 
     <Fact>
