@@ -233,9 +233,9 @@ Public Class CarStructure
     End Function
 
     Public Shared Function setData(ByVal data As Date) As String
-        ' Formats 3 and 107 are picked from the current culture's format list. Removing "/", ":",
-        ' spaces and every "M" turns AM/PM into the single A or P that getData reads.
-        Return (data.GetDateTimeFormats()(3) & data.GetDateTimeFormats()(107)).Replace("/", "").Replace(":", "").Replace("M", "").Replace(" ", "")
+        ' The layout getData reads and My.Settings.CurData holds, in any culture: MMDDYYYY, then
+        ' the time as TCs.GetTime forms it, so a time in the 00 hour stays 00 with A.
+        Return data.ToString("MMddyyyy", Globalization.CultureInfo.InvariantCulture) & TCs.GetTime(data.ToString("HH"), data.ToString("mm"))
     End Function
 
     ''' <summary>

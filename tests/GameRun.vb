@@ -46,14 +46,23 @@ Public Class GameRun
         Return String.Join(" ", parts)
     End Function
 
-    ''' <summary>A new game folder, or, to restart, the folder of an earlier run.</summary>
-    Public Sub New(Optional ByVal gameFolder As String = Nothing)
+    ''' <summary>A new game folder, or, to restart, the folder of an earlier run; the scripts run
+    ''' in the culture named, or in the machine's.</summary>
+    Public Sub New(Optional ByVal gameFolder As String = Nothing, Optional ByVal culture As String = Nothing)
         Folder = If(gameFolder, IO.Path.Combine(IO.Path.GetTempPath(), "tt-" & Guid.NewGuid().ToString("N")))
         Dim setup As New AppDomainSetup()
         setup.ApplicationBase = AppDomain.CurrentDomain.BaseDirectory
         Domain = AppDomain.CreateDomain("game", Nothing, setup)
+        If culture IsNot Nothing Then
+            Domain.SetData("culture", culture)
+            Domain.DoCallBack(AddressOf UseCulture)
+        End If
         Session = CType(Domain.CreateInstanceAndUnwrap("GTA", "GameHost.Session"), GameHost.Session)
         Session.Start(Folder, IO.Path.Combine(setup.ApplicationBase, "TimeTravel.dll"), False)
+    End Sub
+
+    Private Shared Sub UseCulture()
+        Globalization.CultureInfo.DefaultThreadCurrentCulture = New Globalization.CultureInfo(CStr(AppDomain.CurrentDomain.GetData("culture")))
     End Sub
 
     ''' <summary>Plays the lines and returns what the player saw and heard meanwhile.</summary>

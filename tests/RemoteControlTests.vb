@@ -14,6 +14,11 @@ Public Class RemoteControlTests
             Assert.Contains("camera active, looking at DELTWO#", game.Play("press C", "state"))
             Assert.DoesNotContain("camera active", game.Play("press C", "state"))
             Assert.Matches("car DELTWO#\d+ at \(0\.00, 2[0-9]\.", game.Play("drive 10", "wait 2000", "state"))
+            ' A whole 20 mph shows 2 0 0; a speed printed in exponent form shows 0 0.
+            shown = game.Play("drive 8.940785", "wait 100", "screen", "drive 0.000004", "wait 100", "screen")
+            Assert.Contains("sprite sd_n_2.png", shown)
+            Assert.DoesNotContain("sd_n_9.png", shown)
+            Assert.DoesNotContain("error in script", shown)
             shown = game.Play("exit", "state")
             Assert.Contains("player: at (0.00, -3.00, -2.00), on foot, health", shown)
             Assert.DoesNotContain("Marty1985", shown)
@@ -22,9 +27,10 @@ Public Class RemoteControlTests
 
     <Fact>
     Public Sub ARemoteTripEndsTheControlAndTheCarReturnsAtItsDate()
-        Using game As New GameRun()
+        Using game As New GameRun(culture:="de-DE")
             Dim shown As String = game.Play(ReadyForRemoteControl("102619851230"), "press R", "wait 500", "drive 40", "wait 7000", "state")
             Assert.Contains("subtitle: OCT 26 1985 12:30PM", shown)
+            Assert.DoesNotContain("error in script", shown)
             Assert.Contains("on foot", shown)
             Assert.Contains("hidden, frozen", shown)
             Assert.Contains("engine off, hidden", game.Play("clock 12:20", "wait 3000", "state"))
