@@ -1,8 +1,8 @@
 Imports GTA
 
 ''' <summary>
-''' Lets the player on foot swap the hook accessory by standing at a fixed point beside the active
-''' car.
+''' Lets the player on foot swap the hook accessory by standing at a fixed point beside the nearest
+''' DELONE time machine.
 ''' </summary>
 Public Class DeloreanControl
     Inherits Script
@@ -27,9 +27,8 @@ Public Class DeloreanControl
                         ElseIf KeyCoolDown < 0 Then
                             KeyCoolDown = 0
                         End If
-                        ' The spot is 1.1 units to the side and 0.55 up in the active car's local
-                        ' frame, measured on the active car rather than on v.
-                        Dim pos As Vector3 = CarStructure.DeLoreans.List(CarStructure.DeLoreans.ActiveCar).Car.GetOffsetPosition(New Vector3(1.1, 0, 0.55))
+                        ' The spot is 1.1 units to the side and 0.55 up in v's local frame.
+                        Dim pos As Vector3 = v.GetOffsetPosition(New Vector3(1.1, 0, 0.55))
                         If Player.Character.Position.DistanceTo(pos) <= 0.5 Then
                             ' HookKept hides only the mount prompt. The key below still swaps the
                             ' extras.

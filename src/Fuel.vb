@@ -74,12 +74,13 @@ Public Class Fuel
                         CarStructure.DeLoreans.List(delnum).Car.FreezePosition = True
 
                         Empty = True
+                        FuelCar = delnum
 
                         If Veh.Model.Hash = My.Settings.DELONE Then
 
                             If Plutonium > 0 Then
 
-                                ' State 1 makes the per-frame handler open the active car's trunk
+                                ' State 1 makes the per-frame handler open the refuelled car's trunk
                                 ' by 0.15 a frame until it reaches 1.0. From 0 that takes 7
                                 ' frames, ending at 1.05, after which the state becomes 2.
                                 MrFusionState = 1
@@ -152,7 +153,7 @@ Public Class Fuel
                             Empty = False
 
                             NativeCalls.StopAnimation(Player.Character)
-                            TimeTravel.StopAllFx(CarStructure.DeLoreans.ActiveCar)
+                            TimeTravel.StopAllFx(delnum)
 
                             Game.WaitInCurrentScript(911)
 
@@ -183,6 +184,8 @@ Public Class Fuel
 
     Private effect As Integer
     Private effect2 As Integer
+    ' The car being refuelled, whose trunk the per-frame handler opens and closes.
+    Private FuelCar As Integer
 #End Region
 
 #Region "OnTick, Mr Fusion and Blink"
@@ -190,16 +193,16 @@ Public Class Fuel
     Private Sub Fuel_PerFrameDrawing(ByVal sender As Object, ByVal e As GTA.GraphicsEventArgs) _
         Handles Me.PerFrameDrawing
         With CarStructure.DeLoreans.List
-            If Exists(CarStructure.DeLoreans.List(CarStructure.DeLoreans.ActiveCar).Car) Then
+            If Exists(CarStructure.DeLoreans.List(FuelCar).Car) Then
                 If MrFusionState = 1 Then
-                    If CarStructure.DeLoreans.List(CarStructure.DeLoreans.ActiveCar).Car.Door(VehicleDoor.Trunk).Angle < 1.0F Then
-                        CarStructure.DeLoreans.List(CarStructure.DeLoreans.ActiveCar).Car.Door(VehicleDoor.Trunk).Angle += 0.15
+                    If CarStructure.DeLoreans.List(FuelCar).Car.Door(VehicleDoor.Trunk).Angle < 1.0F Then
+                        CarStructure.DeLoreans.List(FuelCar).Car.Door(VehicleDoor.Trunk).Angle += 0.15
                     Else
                         MrFusionState = 2
                     End If
                 ElseIf MrFusionState = -1 Then
-                    If CarStructure.DeLoreans.List(CarStructure.DeLoreans.ActiveCar).Car.Door(VehicleDoor.Trunk).Angle > 0.0F Then _
-                        CarStructure.DeLoreans.List(CarStructure.DeLoreans.ActiveCar).Car.Door(VehicleDoor.Trunk).Angle -= 0.2
+                    If CarStructure.DeLoreans.List(FuelCar).Car.Door(VehicleDoor.Trunk).Angle > 0.0F Then _
+                        CarStructure.DeLoreans.List(FuelCar).Car.Door(VehicleDoor.Trunk).Angle -= 0.2
                 End If
             End If
         End With

@@ -708,10 +708,10 @@ Public Class KnightRider
 
     ''' <summary>
     ''' Runs every script tick and pushes the rocket with force 60 + Knight.Speed, so 80 at speed
-    ''' 20.
+    ''' 20. A rocket in flight goes on even when another weapon has been selected since.
     ''' </summary>
     Private Sub Weapons_tick(sender As Object, e As EventArgs) Handles Me.Tick
-        If WeaponType = 1 Then
+        If WeaponType = 1 Or Exists(Rocket) Then
             If Not Exists(Rocket) OrElse Not Exists(Knight) Then
                 Exit Sub
             Else

@@ -74,7 +74,7 @@ Public Class NativeCalls : Inherits Script
         Dim flag2 As AnimationFlags = If(InsideCar = True, AnimationFlags.Unknown09, AnimationFlags.None)
         Dim flag3, flag4 As AnimationFlags
         If CanWalk Then
-            flag3 = AnimationFlags.Unknown09 And flag4 = AnimationFlags.Unknown11
+            flag3 = AnimationFlags.Unknown09 : flag4 = AnimationFlags.Unknown11
         Else
             flag3 = AnimationFlags.None And flag3 = AnimationFlags.None
         End If

@@ -208,8 +208,8 @@ Public Class TTMenu
 
         'ClothesMenu menu
         ClothesMenu.addItem(99, "99", "Nico McFly Clothes", "", "")
-        MartyChar.addItem(0, "0", "Era:  " & BTTFpeds.EraDefault, "", "")
-        MartyChar.addItem(1, "1", "Outfit:  " & BTTFpeds.EraDefault, "", "")
+        ClothesMenu.addItem(0, "0", "Era:  " & BTTFpeds.EraDefault, "", "")
+        ClothesMenu.addItem(1, "1", "Outfit:  " & BTTFpeds.EraDefault, "", "")
 
 
         'custom delorean menu
@@ -222,7 +222,7 @@ Public Class TTMenu
         CustomDeloreanMenu.addItem(6, "6", "Hover Mode:  < No >", "", "")
         CustomDeloreanMenu.addItem(7, "7", "Color:  < 0 >", "", "")
         CustomDeloreanMenu.addItem(8, "8", "Corona color:  < 0 >", "", "")
-        CustomDeloreanMenu.addItem(9, "8", "Build Custom Delorean", "", "")
+        CustomDeloreanMenu.addItem(9, "9", "Build Custom Delorean", "", "")
     End Sub
     Private Sub RedefineKeysMenuNavigation_KeyDown(ByVal sender As Object, ByVal e As GTA.KeyEventArgs) Handles Me.KeyDown
         If RedefKeyMenu.bMenuON = False Then Exit Sub
@@ -688,7 +688,7 @@ Public Class TTMenu
                         If Player.Character.isInVehicle = True Then
                             NativeCalls.Msg("You must be on foot!", 3000, False, False)
                         Else
-                            TruckMenu.bMenuON = False
+                            MainMenu.bMenuON = False
                             Player.CanControlCharacter = True
                             SpawnKITT()
                         End If
@@ -983,9 +983,8 @@ Public Class TTMenu
         SpawnedCar.Dirtyness = 0
         SpawnedCar.Extras(1).Enabled = False
         SpawnedCar.Visible = False
-        ' The heading is half the player's heading. For example, a player facing 270 gets a car
-        ' facing 135.
-        Native.Function.Call("SET_CAR_HEADING", SpawnedCar, Player.Character.Heading / 2)
+        ' The car faces the way the player faces.
+        Native.Function.Call("SET_CAR_HEADING", SpawnedCar, Player.Character.Heading)
         Player.Character.WarpIntoVehicle(SpawnedCar, VehicleSeat.Driver)
         EngineState.GetInSwitchOn = False
         EngineState.SetEngineON(SpawnedCar, False, False)
@@ -1048,10 +1047,10 @@ Public Class TTMenu
 
         If Exists(KnightRider.Knight) = True AndAlso Exists(KnightRider.SPMode) Then
 
-            ' Nothing happens if the player is already in the last vehicle. An existing driver ped
-            ' is removed before a new one is created.
-            If Player.Character.isInVehicle(Player.LastVehicle) Then Exit Sub
-            If Player.LastVehicle.isSeatFree(VehicleSeat.Driver) = False Then
+            ' Nothing happens if the player is already in KITT. An existing driver ped is removed
+            ' before a new one is created.
+            If Player.Character.isInVehicle(KnightRider.Knight) Then Exit Sub
+            If KnightRider.Knight.isSeatFree(VehicleSeat.Driver) = False Then
                 KnightRider.ped1.Delete()
             End If
             NativeCalls.Msg("AutoCruise Active", 5000, False, False)
