@@ -137,6 +137,8 @@ Public Class Trainer
 
             e.Graphics.Scaling = FontScaling.Pixel
             kmph = Player.Character.CurrentVehicle.Speed * My.Settings.SpeedMultiplier
+            ' The readouts take their digits from this text, the speed cut after one decimal.
+            Dim kmphText As String = Format(Int(kmph * 10) / 10, "0.0")
 
             ' The remote-control readout is drawn for any vehicle, since this branch does not
             ' check isDelorean.
@@ -153,14 +155,14 @@ Public Class Trainer
                             ' first decimal, so the value is truncated, not rounded: 7.43 gives
                             ' "7.4" and shows 7, 9.99 still shows 9, and a speed too small for
                             ' plain digits gives "0.0".
-                            e.Graphics.DrawSprite(NumD(CInt(Format(Int(kmph * 10) / 10, "0.0")(0).ToString())), ChangeSize.pNumDigitSpeed(0), Color.FromArgb(255, 114, 106))
+                            e.Graphics.DrawSprite(NumD(CInt(kmphText(0).ToString())), ChangeSize.pNumDigitSpeed(0), Color.FromArgb(255, 114, 106))
 
 
                         ElseIf kmph >= 10 AndAlso kmph < 88 Then 'Two Digits
                             ' Tens come from NumND and units from NumD, read from the text: 45.6
                             ' gives "45.6" and shows 4 then 5.
-                            e.Graphics.DrawSprite(NumND(CInt(Format(Int(kmph * 10) / 10, "0.0")(0).ToString())), ChangeSize.pNumDigitSpeed(1), Color.FromArgb(255, 114, 106))
-                            e.Graphics.DrawSprite(NumD(CInt(Format(Int(kmph * 10) / 10, "0.0")(1).ToString())), ChangeSize.pNumDigitSpeed(0), Color.FromArgb(255, 114, 106))
+                            e.Graphics.DrawSprite(NumND(CInt(kmphText(0).ToString())), ChangeSize.pNumDigitSpeed(1), Color.FromArgb(255, 114, 106))
+                            e.Graphics.DrawSprite(NumD(CInt(kmphText(1).ToString())), ChangeSize.pNumDigitSpeed(0), Color.FromArgb(255, 114, 106))
 
                         ElseIf kmph >= 88 Then 'Over Speed
                             ' From 88 upward the readout holds at 88 and does not show the real
@@ -242,16 +244,16 @@ Public Class Trainer
                     e.Graphics.DrawSprite(NumD(0), New RectangleF(Game.Resolution.Width - 208, Game.Resolution.Height - 154, 72, 115.5), Color.FromArgb(254, 255, 55))
                     e.Graphics.DrawSprite(NumND(0), New RectangleF(Game.Resolution.Width - 130, Game.Resolution.Height - 154, 72, 115.5), Color.FromArgb(254, 255, 55))
                 ElseIf kmph < 10 Then
-                    e.Graphics.DrawSprite(NumD(CInt(Format(Int(kmph * 10) / 10, "0.0")(0).ToString())), New RectangleF(Game.Resolution.Width - 208, Game.Resolution.Height - 154, 72, 115.5), Color.FromArgb(254, 255, 55))
+                    e.Graphics.DrawSprite(NumD(CInt(kmphText(0).ToString())), New RectangleF(Game.Resolution.Width - 208, Game.Resolution.Height - 154, 72, 115.5), Color.FromArgb(254, 255, 55))
                     ' The second digit is the character after the decimal point: 7.43 gives
                     ' "7.4", and index 2 is 4, so the readout shows 7 then 4. A whole 7 gives "7.0".
-                    e.Graphics.DrawSprite(NumND(CInt(Format(Int(kmph * 10) / 10, "0.0")(2).ToString())), New RectangleF(Game.Resolution.Width - 130, Game.Resolution.Height - 154, 72, 115.5), Color.FromArgb(254, 255, 55))
+                    e.Graphics.DrawSprite(NumND(CInt(kmphText(2).ToString())), New RectangleF(Game.Resolution.Width - 130, Game.Resolution.Height - 154, 72, 115.5), Color.FromArgb(254, 255, 55))
                 ElseIf kmph >= 10 AndAlso kmph < 99 Then
-                    e.Graphics.DrawSprite(NumND(CInt(Format(Int(kmph * 10) / 10, "0.0")(0).ToString())), New RectangleF(Game.Resolution.Width - 288, Game.Resolution.Height - 154, 72, 115.5), Color.FromArgb(254, 255, 55))
-                    e.Graphics.DrawSprite(NumD(CInt(Format(Int(kmph * 10) / 10, "0.0")(1).ToString())), New RectangleF(Game.Resolution.Width - 208, Game.Resolution.Height - 154, 72, 115.5), Color.FromArgb(254, 255, 55))
+                    e.Graphics.DrawSprite(NumND(CInt(kmphText(0).ToString())), New RectangleF(Game.Resolution.Width - 288, Game.Resolution.Height - 154, 72, 115.5), Color.FromArgb(254, 255, 55))
+                    e.Graphics.DrawSprite(NumD(CInt(kmphText(1).ToString())), New RectangleF(Game.Resolution.Width - 208, Game.Resolution.Height - 154, 72, 115.5), Color.FromArgb(254, 255, 55))
                     ' Index 3 is the first decimal: 45.67 gives "45.6" and shows 4, 5 and 6, and
                     ' a whole 45 gives "45.0".
-                    e.Graphics.DrawSprite(NumND(CInt(Format(Int(kmph * 10) / 10, "0.0")(3).ToString())), New RectangleF(Game.Resolution.Width - 130, Game.Resolution.Height - 154, 72, 115.5), Color.FromArgb(254, 255, 55))
+                    e.Graphics.DrawSprite(NumND(CInt(kmphText(3).ToString())), New RectangleF(Game.Resolution.Width - 130, Game.Resolution.Height - 154, 72, 115.5), Color.FromArgb(254, 255, 55))
                 ElseIf kmph >= 99 Then
                     ' From 99 upward all three places show 9.
                     e.Graphics.DrawSprite(NumND(9), New RectangleF(Game.Resolution.Width - 288, Game.Resolution.Height - 154, 72, 115.5), Color.FromArgb(254, 255, 55))
