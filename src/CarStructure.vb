@@ -207,9 +207,9 @@ Public Class CarStructure
     ''' </summary>
     Public Shared Function isInDeloreans(ByVal car As GTA.Vehicle) As Integer
         FindCar = car
-        Return Array.FindIndex(DeLoreans.List, AddressOf ProductGT10)
+        Return Array.FindIndex(DeLoreans.List, AddressOf HoldsFindCar)
     End Function
-    Private Shared Function ProductGT10(ByVal car As CarProp) As Boolean
+    Private Shared Function HoldsFindCar(ByVal car As CarProp) As Boolean
         If car.Car = FindCar Then
             Return True
         Else

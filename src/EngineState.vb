@@ -23,8 +23,8 @@ Public Class EngineState
     Private Restarted As Integer = 0
     Private tDead As Integer
     Public Shared DeadCounterOn As Boolean = False
-    Private s As Boolean = False
-    Private s2 As Boolean = True
+    Private CrankingSoundOn As Boolean = False
+    Private CrankingStopPlayed As Boolean = True
     Private RandomDefined As Integer = 0
     Dim WithEvents tForcingOFF As New GTA.Timer
     Public Sub New()
@@ -129,21 +129,21 @@ Public Class EngineState
                                                     ' the key pauses the count but never resets it, so
                                                     ' cranking can be spread over several presses.
                                                     tDead += 1
-                                                    ' s and s2 make the cranking sound start once per
-                                                    ' press and the stop sound play once per release,
-                                                    ' instead of every tick.
-                                                    If Not s Then
+                                                    ' The cranking sound starts once per press and the
+                                                    ' stop sound plays once per release, instead of every
+                                                    ' tick.
+                                                    If Not CrankingSoundOn Then
                                                         AudioPlayer.Play(Sounds.DelStarting, "")
-                                                        s = True
-                                                        s2 = False
+                                                        CrankingSoundOn = True
+                                                        CrankingStopPlayed = False
                                                     End If
                                                 Else
-                                                    s = False
-                                                    If Not s2 Then
+                                                    CrankingSoundOn = False
+                                                    If Not CrankingStopPlayed Then
                                                         AudioPlayer.Play(Sounds.DelStartingStop, "")
                                                         Game.WaitInCurrentScript(100)
                                                         AudioPlayer.StopAudio(Sounds.DelStarting)
-                                                        s2 = True
+                                                        CrankingStopPlayed = True
                                                     End If
                                                     Player.Character.Task.ClearAll()
                                                 End If
@@ -162,7 +162,7 @@ Public Class EngineState
                                     tDead = 0
                                     AudioPlayer.Play(Sounds.DelStart, "")
                                     AudioPlayer.StopAudio(Sounds.DelStarting)
-                                    s2 = True
+                                    CrankingStopPlayed = True
                                     Restarted = 0
                                     .EngineIsDead = False
                                     .isEngineRunning = True

@@ -58,11 +58,11 @@ Public Class Fuel
                     ' A car that is already full is left alone.
                     If CarStructure.DeLoreans.List(delnum).Full Then Exit Sub
                     ' Refuel point in car space: 0.05 left of centre, 2.4 behind it and 0.55 up.
-                    Dim mrfus2 As Vector3 = CarStructure.DeLoreans.List(delnum).Car.GetOffsetPosition(New Vector3(-0.05F, -2.4F, 0.55F))
+                    Dim RefuelPoint As Vector3 = CarStructure.DeLoreans.List(delnum).Car.GetOffsetPosition(New Vector3(-0.05F, -2.4F, 0.55F))
 
                     ' The player must stand within 0.3 units of the refuel point behind the car,
                     ' or the key press does nothing.
-                    If Player.Character.Position.DistanceTo(mrfus2) <= "0.3" Then
+                    If Player.Character.Position.DistanceTo(RefuelPoint) <= "0.3" Then
 
                         Player.Character.Task.ClearAllImmediately()
                         Player.Character.Weapons.Select(Weapon.Unarmed)

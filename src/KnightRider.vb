@@ -9,14 +9,14 @@ Public Class KnightRider
     ''' State is Shared, so every instance of the script reads and writes the same values.
     ''' ScannerMode is 0 (off), 1 or 2. SPMA is True while the pursuit body is the one being driven.
     ''' </summary>
-    Public Shared doortime As Double = 0, doorangle As Double, doortime2 As Double = 0, doortime3 As Double = 0, doorangle2 As Double, doorangle3 As Double, cdoorangle As Double, HoodAngle As Double, Dest As Vector3, PDest As Vector3, PPos As Vector3, pos As Vector3, ZPos As Vector3, Dir As Vector3, Knight As Vehicle, CHead As Integer, SPMode As Vehicle, NearCar As Vehicle, Offset1 As Vector3, Rock As Vector3, lightangle As Integer, lighttime As Integer, Speed As Integer, KHeading As Integer, Driving As Integer, Head As Integer, WeaponType As Integer, Wayp As Blip, KittBlip As Blip, timeOut As Short = 0, SPMA As Boolean, IsInConv As Boolean = False, SCOn As Boolean, SuperPMode As Boolean, ConvTime As Integer = 0, sound As Boolean = False, soundF As Boolean = False, TurboB As Boolean = False, SYPlay As Boolean = False, Kitt As String = "KittNC", SPM As String = "KittSPM", ScannerKitt As Boolean = False, DueRuoteKitt As Boolean = False, KRSpawn As Boolean = False, ACEn As Boolean = False, PursMode As Boolean = False, ConversionDone As Boolean = False, ScannerMode As Integer = 0, TDoor As Boolean = False, OnTwoWheels As Boolean = False, RocketLaunched As Boolean = False
+    Public Shared doortime As Double = 0, doorangle As Double, doortime2 As Double = 0, doortime3 As Double = 0, doorangle2 As Double, doorangle3 As Double, cdoorangle As Double, HoodAngle As Double, Dest As Vector3, PDest As Vector3, PPos As Vector3, pos As Vector3, ZPos As Vector3, Dir As Vector3, Knight As Vehicle, CHead As Integer, SPMode As Vehicle, NearCar As Vehicle, Offset1 As Vector3, Rock As Vector3, lightangle As Integer, lighttime As Integer, Speed As Integer, KHeading As Integer, Driving As Integer, Head As Integer, WeaponType As Integer, Wayp As Blip, KittBlip As Blip, timeOut As Short = 0, SPMA As Boolean, IsInConv As Boolean = False, SCOn As Boolean, SuperPMode As Boolean, ConvTime As Integer = 0, EnterSoundPlayed As Boolean = False, VoicePlayed As Boolean = False, TurboB As Boolean = False, SYPlay As Boolean = False, Kitt As String = "KittNC", SPM As String = "KittSPM", ScannerKitt As Boolean = False, DueRuoteKitt As Boolean = False, KRSpawn As Boolean = False, ACEn As Boolean = False, PursMode As Boolean = False, ConversionDone As Boolean = False, ScannerMode As Integer = 0, TDoor As Boolean = False, OnTwoWheels As Boolean = False, RocketLaunched As Boolean = False
     Public Shared Hydraulic As Boolean = False, ACPedInt As Integer, ACPedStr = "M_Y_BOUNCER_02", ped1 As Ped, ped2 As Ped, TPed As Ped, SPed As Ped, MPed As Ped, PModel As Model, NCBlip As Blip, SPMBlip As Blip, Rocket As GTA.Object, Rocket2 As GTA.Object, Effect1 As Integer, Effect2 As Integer
     ''' <summary>
     ''' Key is overwritten by every key handler. Each handler reloads it right before comparing, so
     ''' its value only holds within a single handler call.
     ''' </summary>
     Public Shared Key As Keys, AudioFolder As String, ini As SettingsFile, rot As Quaternion, rot2 As Quaternion, CoefFPS As Integer, RocketHash As Integer
-    Private WithEvents Scanner As Timer, Lights As Timer, PursuitMode As Timer, RLaunch As Timer, DetTrailer As Timer, ACDest As Timer, TwoWheels As Timer
+    Private WithEvents Scanner As Timer, Lights As Timer, EnterSound As Timer, RLaunch As Timer, DetTrailer As Timer, ACDest As Timer, TwoWheels As Timer
     ''' <summary>
     ''' Door indices used to move the scanner and headlight panels through CONTROL_CAR_DOOR and the
     ''' Door indexer.
@@ -37,9 +37,9 @@ Public Class KnightRider
         Lights = New Timer
         Lights.Interval = 1
         Lights.Start()
-        PursuitMode = New Timer
-        PursuitMode.Interval = 1
-        PursuitMode.Start()
+        EnterSound = New Timer
+        EnterSound.Interval = 1
+        EnterSound.Start()
         RLaunch = New Timer
         RLaunch.Interval = 1
         RLaunch.Start()
@@ -464,15 +464,15 @@ Public Class KnightRider
     End Sub
 
     ''' <summary>
-    ''' Runs on the PursuitMode timer. The first entry in a session plays the voice clip and sets
-    ''' soundF. Later entries play KittBack instead. Leaving the car clears sound, so the clip plays
-    ''' again on the next entry.
+    ''' Runs on the EnterSound timer. The first entry in a session plays the voice clip and sets
+    ''' VoicePlayed. Later entries play KittBack instead. Leaving the car clears EnterSoundPlayed,
+    ''' so the clip plays again on the next entry.
     ''' </summary>
-    Public Sub EnterSound_Tick(sender As Object, e As EventArgs) Handles PursuitMode.Tick
+    Public Sub EnterSound_Tick(sender As Object, e As EventArgs) Handles EnterSound.Tick
         If Player.Character.isSittingInVehicle Then
             If Player.Character.CurrentVehicle.Model = Kitt Or Player.Character.CurrentVehicle.Model = SPM Then
-                If Not sound Then
-                    If Not soundF Then
+                If Not EnterSoundPlayed Then
+                    If Not VoicePlayed Then
                         EnterSoundF_Playaudio()
                     Else
                         EnterSound_Playaudio()
@@ -481,7 +481,7 @@ Public Class KnightRider
                 End If
             End If
         Else
-            sound = False
+            EnterSoundPlayed = False
         End If
     End Sub
 
@@ -489,23 +489,23 @@ Public Class KnightRider
         If Player.Character.isSittingInVehicle Then
             If Player.Character.CurrentVehicle.Model = Kitt Or Player.Character.CurrentVehicle.Model = SPM Then
                 AudioPlayer.Play(Sounds.KittVoice, "")
-                sound = True
-                soundF = True
+                EnterSoundPlayed = True
+                VoicePlayed = True
             End If
         Else
-            sound = False
-            soundF = True
+            EnterSoundPlayed = False
+            VoicePlayed = True
         End If
     End Sub
 
     Public Sub EnterSound_Playaudio()
         If Player.Character.isSittingInVehicle Then
             If Player.Character.CurrentVehicle.Model = Kitt Or Player.Character.CurrentVehicle.Model = SPM Then
-                sound = True
+                EnterSoundPlayed = True
                 AudioPlayer.Play(Sounds.KittBack, "")
             End If
         Else
-            sound = False
+            EnterSoundPlayed = False
             AudioPlayer.StopAudio(Sounds.KittBack)
         End If
     End Sub
@@ -845,8 +845,8 @@ Public Class KnightRider
                     ' Each bar covers 20 units of Speed * SpeedMultiplier. Below 20 no bar is
                     ' drawn, and 300 or more shows bar 15. For example, a speed of 55 with a
                     ' multiplier of 2 gives 110, which is bar 5.
-                    Dim SpeedPv As Integer = VehicleHUD.Speed * My.Settings.SpeedMultiplier
-                    If SpeedPv >= 20 And SpeedPv < 40 Then : e.Graphics.DrawSprite(SpeedoBar1, ChangeSize.KittBackGround) : ElseIf SpeedPv >= 40 And SpeedPv < 60 Then : e.Graphics.DrawSprite(SpeedoBar2, ChangeSize.KittBackGround) : ElseIf SpeedPv >= 60 And SpeedPv < 80 Then : e.Graphics.DrawSprite(SpeedoBar3, ChangeSize.KittBackGround) : ElseIf SpeedPv >= 80 And SpeedPv < 100 Then : e.Graphics.DrawSprite(SpeedoBar4, ChangeSize.KittBackGround) : ElseIf SpeedPv >= 100 And SpeedPv < 120 Then : e.Graphics.DrawSprite(SpeedoBar5, ChangeSize.KittBackGround) : ElseIf SpeedPv >= 120 And SpeedPv < 140 Then : e.Graphics.DrawSprite(SpeedoBar6, ChangeSize.KittBackGround) : ElseIf SpeedPv >= 140 And SpeedPv < 160 Then : e.Graphics.DrawSprite(SpeedoBar7, ChangeSize.KittBackGround) : ElseIf SpeedPv >= 160 And SpeedPv < 180 Then : e.Graphics.DrawSprite(SpeedoBar8, ChangeSize.KittBackGround) : ElseIf SpeedPv >= 180 And SpeedPv < 200 Then : e.Graphics.DrawSprite(SpeedoBar9, ChangeSize.KittBackGround) : ElseIf SpeedPv >= 200 And SpeedPv < 220 Then : e.Graphics.DrawSprite(SpeedoBar10, ChangeSize.KittBackGround) : ElseIf SpeedPv >= 220 And SpeedPv < 240 Then : e.Graphics.DrawSprite(SpeedoBar11, ChangeSize.KittBackGround) : ElseIf SpeedPv >= 240 And SpeedPv < 260 Then : e.Graphics.DrawSprite(SpeedoBar12, ChangeSize.KittBackGround) : ElseIf SpeedPv >= 260 And SpeedPv < 280 Then : e.Graphics.DrawSprite(SpeedoBar13, ChangeSize.KittBackGround) : ElseIf SpeedPv >= 280 And SpeedPv < 300 Then : e.Graphics.DrawSprite(SpeedoBar14, ChangeSize.KittBackGround) : ElseIf SpeedPv >= 300 Then : e.Graphics.DrawSprite(SpeedoBar15, ChangeSize.KittBackGround) : End If
+                    Dim SpeedMph As Integer = VehicleHUD.Speed * My.Settings.SpeedMultiplier
+                    If SpeedMph >= 20 And SpeedMph < 40 Then : e.Graphics.DrawSprite(SpeedoBar1, ChangeSize.KittBackGround) : ElseIf SpeedMph >= 40 And SpeedMph < 60 Then : e.Graphics.DrawSprite(SpeedoBar2, ChangeSize.KittBackGround) : ElseIf SpeedMph >= 60 And SpeedMph < 80 Then : e.Graphics.DrawSprite(SpeedoBar3, ChangeSize.KittBackGround) : ElseIf SpeedMph >= 80 And SpeedMph < 100 Then : e.Graphics.DrawSprite(SpeedoBar4, ChangeSize.KittBackGround) : ElseIf SpeedMph >= 100 And SpeedMph < 120 Then : e.Graphics.DrawSprite(SpeedoBar5, ChangeSize.KittBackGround) : ElseIf SpeedMph >= 120 And SpeedMph < 140 Then : e.Graphics.DrawSprite(SpeedoBar6, ChangeSize.KittBackGround) : ElseIf SpeedMph >= 140 And SpeedMph < 160 Then : e.Graphics.DrawSprite(SpeedoBar7, ChangeSize.KittBackGround) : ElseIf SpeedMph >= 160 And SpeedMph < 180 Then : e.Graphics.DrawSprite(SpeedoBar8, ChangeSize.KittBackGround) : ElseIf SpeedMph >= 180 And SpeedMph < 200 Then : e.Graphics.DrawSprite(SpeedoBar9, ChangeSize.KittBackGround) : ElseIf SpeedMph >= 200 And SpeedMph < 220 Then : e.Graphics.DrawSprite(SpeedoBar10, ChangeSize.KittBackGround) : ElseIf SpeedMph >= 220 And SpeedMph < 240 Then : e.Graphics.DrawSprite(SpeedoBar11, ChangeSize.KittBackGround) : ElseIf SpeedMph >= 240 And SpeedMph < 260 Then : e.Graphics.DrawSprite(SpeedoBar12, ChangeSize.KittBackGround) : ElseIf SpeedMph >= 260 And SpeedMph < 280 Then : e.Graphics.DrawSprite(SpeedoBar13, ChangeSize.KittBackGround) : ElseIf SpeedMph >= 280 And SpeedMph < 300 Then : e.Graphics.DrawSprite(SpeedoBar14, ChangeSize.KittBackGround) : ElseIf SpeedMph >= 300 Then : e.Graphics.DrawSprite(SpeedoBar15, ChangeSize.KittBackGround) : End If
 
                 End If
             End If

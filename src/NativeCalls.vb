@@ -258,10 +258,10 @@ Public Class NativeCalls : Inherits Script
     End Sub
     Public Shared Sub VehicleIce(ByVal ice As Double)
         ' Always acts on the active car, not on a car passed in.
-        Dim DeloreanShadow As GTA.Vehicle = CarStructure.DeLoreans.List(CarStructure.DeLoreans.ActiveCar).Car
-        [Function].Call("SET_VEHICLE_DIRT_LEVEL", DeloreanShadow, ice) ' 0=no ice, 15=on ice
+        Dim ActiveDelorean As GTA.Vehicle = CarStructure.DeLoreans.List(CarStructure.DeLoreans.ActiveCar).Car
+        [Function].Call("SET_VEHICLE_DIRT_LEVEL", ActiveDelorean, ice) ' 0=no ice, 15=on ice
         ' For these two models the second car gets the same level, but only while it still exists.
-        If DeloreanShadow.Model = My.Settings.DELTWO Or DeloreanShadow.Model = My.Settings.DELHOV Then
+        If ActiveDelorean.Model = My.Settings.DELTWO Or ActiveDelorean.Model = My.Settings.DELHOV Then
             If Game.Exists(CarStructure.DeLoreans.List(CarStructure.DeLoreans.ActiveCar).Car2) Then 'if car still exists
                 [Function].Call("SET_VEHICLE_DIRT_LEVEL", CarStructure.DeLoreans.List(CarStructure.DeLoreans.ActiveCar).Car2, ice)
             End If

@@ -92,7 +92,7 @@ Public Class TTMenu
         width_Coef = Game.Resolution.Width / 1980.0
         height_Coef = Game.Resolution.Height / 1080.0
 
-        Dim strfiller As String
+        Dim strSpeedo As String
         Dim strTac As String
         Dim strBlinkC As String
         Dim strs As Integer = My.Settings.Size
@@ -118,21 +118,21 @@ Public Class TTMenu
             AutoLoadChar = "  Autoload Marty Char.     < No >"
         End If
 
-        ' Only SpeedoType values 0, 1 and 2 produce a label. Any other value leaves strfiller
+        ' Only SpeedoType values 0, 1 and 2 produce a label. Any other value leaves strSpeedo
         ' unassigned, and row 2 is added with no text.
         If My.Settings.SpeedoType = 0 Then
-            strfiller = "  Speedo Style                  < Both >"
+            strSpeedo = "  Speedo Style                  < Both >"
         ElseIf My.Settings.SpeedoType = 1 Then
-            strfiller = "  Speedo Style               < Digital >"
+            strSpeedo = "  Speedo Style               < Digital >"
         ElseIf My.Settings.SpeedoType = 2 Then
-            strfiller = "  Speedo Style              < Analog >"
+            strSpeedo = "  Speedo Style              < Analog >"
         End If
         ' menu
         MainMenu.addItem(99, "99", "Settings", "", "") ' sezione
 
         MainMenu.addItem(0, "0", "  HUD Style                          < " & My.Settings.BackGroundStyle & " >", "", "")
         MainMenu.addItem(1, "1", "  HUD Size                         ", "< " & strs & " >", "")
-        MainMenu.addItem(2, "2", strfiller, "", "")
+        MainMenu.addItem(2, "2", strSpeedo, "", "")
         MainMenu.addItem(3, "3", strBlinkC, "", "")
         MainMenu.addItem(4, "4", "  Tachometer Enabled     " & strTac, "", "")
         MainMenu.addItem(5, "5", "  Nico McFly Clothes (coming soon)", "", "")

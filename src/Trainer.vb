@@ -133,12 +133,12 @@ Public Class Trainer
         ' on.
         If Player.Character.isSittingInVehicle = True And My.Settings.Display = True Then
 
-            Dim kmph As Double
+            Dim mph As Double
 
             e.Graphics.Scaling = FontScaling.Pixel
-            kmph = Player.Character.CurrentVehicle.Speed * My.Settings.SpeedMultiplier
+            mph = Player.Character.CurrentVehicle.Speed * My.Settings.SpeedMultiplier
             ' The readouts take their digits from this text, the speed cut after one decimal.
-            Dim kmphText As String = Format(Int(kmph * 10) / 10, "0.0")
+            Dim mphText As String = Format(Int(mph * 10) / 10, "0.0")
 
             ' The remote-control readout is drawn for any vehicle, since this branch does not
             ' check isDelorean.
@@ -149,22 +149,22 @@ Public Class Trainer
                     If (My.Settings.SpeedoType = 0 Or My.Settings.SpeedoType = 1) And CarStructure.isTimeMachine(Player.Character.CurrentVehicle) Then
                         If My.Settings.DigitalSpeedoBackground Then e.Graphics.DrawSprite(DigitSpeedo, ChangeSize.pDigitSpeed)
 
-                        If kmph < 10 Then 'Single Digit
+                        If mph < 10 Then 'Single Digit
 
                             ' The digit is the first character of the number's text, cut after the
                             ' first decimal, so the value is truncated, not rounded: 7.43 gives
                             ' "7.4" and shows 7, 9.99 still shows 9, and a speed too small for
                             ' plain digits gives "0.0".
-                            e.Graphics.DrawSprite(NumD(CInt(kmphText(0).ToString())), ChangeSize.pNumDigitSpeed(0), Color.FromArgb(255, 114, 106))
+                            e.Graphics.DrawSprite(NumD(CInt(mphText(0).ToString())), ChangeSize.pNumDigitSpeed(0), Color.FromArgb(255, 114, 106))
 
 
-                        ElseIf kmph >= 10 AndAlso kmph < 88 Then 'Two Digits
+                        ElseIf mph >= 10 AndAlso mph < 88 Then 'Two Digits
                             ' Tens come from NumND and units from NumD, read from the text: 45.6
                             ' gives "45.6" and shows 4 then 5.
-                            e.Graphics.DrawSprite(NumND(CInt(kmphText(0).ToString())), ChangeSize.pNumDigitSpeed(1), Color.FromArgb(255, 114, 106))
-                            e.Graphics.DrawSprite(NumD(CInt(kmphText(1).ToString())), ChangeSize.pNumDigitSpeed(0), Color.FromArgb(255, 114, 106))
+                            e.Graphics.DrawSprite(NumND(CInt(mphText(0).ToString())), ChangeSize.pNumDigitSpeed(1), Color.FromArgb(255, 114, 106))
+                            e.Graphics.DrawSprite(NumD(CInt(mphText(1).ToString())), ChangeSize.pNumDigitSpeed(0), Color.FromArgb(255, 114, 106))
 
-                        ElseIf kmph >= 88 Then 'Over Speed
+                        ElseIf mph >= 88 Then 'Over Speed
                             ' From 88 upward the readout holds at 88 and does not show the real
                             ' speed.
                             e.Graphics.DrawSprite(NumND(8), ChangeSize.pNumDigitSpeed(1), Color.FromArgb(255, 114, 106))
@@ -223,14 +223,14 @@ Public Class Trainer
                             'DRAWS FAKE SPEEDOMETER
                             e.Graphics.DrawSprite(AnalogSpeedo, ChangeSize.pAnalogSpeed(SpeedoType))
 
-                            If kmph >= 15 AndAlso kmph < 95 Then
+                            If mph >= 15 AndAlso mph < 95 Then
                                 ' The needle angle grows by pi/60 for each unit above 15. At 15 it
                                 ' is about 0.0645, and at 95 it is 80 * pi / 60 + 0.0645, about
                                 ' 4.253, which the 4.25 clamp below continues.
-                                e.Graphics.DrawSprite(AnalogNeedle, ChangeSize.pNeedle(SpeedoType).X, ChangeSize.pNeedle(SpeedoType).Y, ChangeSize.pNeedle(SpeedoType).Width, ChangeSize.pNeedle(SpeedoType).Height, (kmph - 15) * (Math.PI / 60) + 0.06451484913621897)
-                            ElseIf kmph < 15 Then
+                                e.Graphics.DrawSprite(AnalogNeedle, ChangeSize.pNeedle(SpeedoType).X, ChangeSize.pNeedle(SpeedoType).Y, ChangeSize.pNeedle(SpeedoType).Width, ChangeSize.pNeedle(SpeedoType).Height, (mph - 15) * (Math.PI / 60) + 0.06451484913621897)
+                            ElseIf mph < 15 Then
                                 e.Graphics.DrawSprite(AnalogNeedle, ChangeSize.pNeedle(SpeedoType).X, ChangeSize.pNeedle(SpeedoType).Y, ChangeSize.pNeedle(SpeedoType).Width, ChangeSize.pNeedle(SpeedoType).Height, 0.06)
-                            ElseIf kmph >= 95 Then
+                            ElseIf mph >= 95 Then
                                 e.Graphics.DrawSprite(AnalogNeedle, ChangeSize.pNeedle(SpeedoType).X, ChangeSize.pNeedle(SpeedoType).Y, ChangeSize.pNeedle(SpeedoType).Width, ChangeSize.pNeedle(SpeedoType).Height, 4.25)
                             End If
                         End If
@@ -239,22 +239,22 @@ Public Class Trainer
 
             Else
 
-                If kmph = 0 Then
+                If mph = 0 Then
                     ' At zero both places show 0 in the same slots that the under-10 case uses.
                     e.Graphics.DrawSprite(NumD(0), New RectangleF(Game.Resolution.Width - 208, Game.Resolution.Height - 154, 72, 115.5), Color.FromArgb(254, 255, 55))
                     e.Graphics.DrawSprite(NumND(0), New RectangleF(Game.Resolution.Width - 130, Game.Resolution.Height - 154, 72, 115.5), Color.FromArgb(254, 255, 55))
-                ElseIf kmph < 10 Then
-                    e.Graphics.DrawSprite(NumD(CInt(kmphText(0).ToString())), New RectangleF(Game.Resolution.Width - 208, Game.Resolution.Height - 154, 72, 115.5), Color.FromArgb(254, 255, 55))
+                ElseIf mph < 10 Then
+                    e.Graphics.DrawSprite(NumD(CInt(mphText(0).ToString())), New RectangleF(Game.Resolution.Width - 208, Game.Resolution.Height - 154, 72, 115.5), Color.FromArgb(254, 255, 55))
                     ' The second digit is the character after the decimal point: 7.43 gives
                     ' "7.4", and index 2 is 4, so the readout shows 7 then 4. A whole 7 gives "7.0".
-                    e.Graphics.DrawSprite(NumND(CInt(kmphText(2).ToString())), New RectangleF(Game.Resolution.Width - 130, Game.Resolution.Height - 154, 72, 115.5), Color.FromArgb(254, 255, 55))
-                ElseIf kmph >= 10 AndAlso kmph < 99 Then
-                    e.Graphics.DrawSprite(NumND(CInt(kmphText(0).ToString())), New RectangleF(Game.Resolution.Width - 288, Game.Resolution.Height - 154, 72, 115.5), Color.FromArgb(254, 255, 55))
-                    e.Graphics.DrawSprite(NumD(CInt(kmphText(1).ToString())), New RectangleF(Game.Resolution.Width - 208, Game.Resolution.Height - 154, 72, 115.5), Color.FromArgb(254, 255, 55))
+                    e.Graphics.DrawSprite(NumND(CInt(mphText(2).ToString())), New RectangleF(Game.Resolution.Width - 130, Game.Resolution.Height - 154, 72, 115.5), Color.FromArgb(254, 255, 55))
+                ElseIf mph >= 10 AndAlso mph < 99 Then
+                    e.Graphics.DrawSprite(NumND(CInt(mphText(0).ToString())), New RectangleF(Game.Resolution.Width - 288, Game.Resolution.Height - 154, 72, 115.5), Color.FromArgb(254, 255, 55))
+                    e.Graphics.DrawSprite(NumD(CInt(mphText(1).ToString())), New RectangleF(Game.Resolution.Width - 208, Game.Resolution.Height - 154, 72, 115.5), Color.FromArgb(254, 255, 55))
                     ' Index 3 is the first decimal: 45.67 gives "45.6" and shows 4, 5 and 6, and
                     ' a whole 45 gives "45.0".
-                    e.Graphics.DrawSprite(NumND(CInt(kmphText(3).ToString())), New RectangleF(Game.Resolution.Width - 130, Game.Resolution.Height - 154, 72, 115.5), Color.FromArgb(254, 255, 55))
-                ElseIf kmph >= 99 Then
+                    e.Graphics.DrawSprite(NumND(CInt(mphText(3).ToString())), New RectangleF(Game.Resolution.Width - 130, Game.Resolution.Height - 154, 72, 115.5), Color.FromArgb(254, 255, 55))
+                ElseIf mph >= 99 Then
                     ' From 99 upward all three places show 9.
                     e.Graphics.DrawSprite(NumND(9), New RectangleF(Game.Resolution.Width - 288, Game.Resolution.Height - 154, 72, 115.5), Color.FromArgb(254, 255, 55))
                     e.Graphics.DrawSprite(NumD(9), New RectangleF(Game.Resolution.Width - 208, Game.Resolution.Height - 154, 72, 115.5), Color.FromArgb(254, 255, 55))
