@@ -62,7 +62,7 @@ Public Class Fuel
 
                     ' The player must stand within 0.3 units of the refuel point behind the car,
                     ' or the key press does nothing.
-                    If Player.Character.Position.DistanceTo(RefuelPoint) <= "0.3" Then
+                    If Player.Character.Position.DistanceTo(RefuelPoint) <= 0.3 Then
 
                         Player.Character.Task.ClearAllImmediately()
                         Player.Character.Weapons.Select(Weapon.Unarmed)

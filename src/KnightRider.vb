@@ -150,8 +150,8 @@ Public Class KnightRider
                         ' from 0 that is 16 steps, ending at 1.056. The closing branch below then
                         ' takes over.
                         If doortime2 < 1 Then
-                            Native.Function.Call("CONTROL_CAR_DOOR", Knight, CType(KittDoors.Scanner, Integer), True, (Knight.Door(CType(KittDoors.Scanner, VehicleDoor)).Angle + (0.067)))
-                            doortime2 = doortime2 + (0.066)
+                            Native.Function.Call("CONTROL_CAR_DOOR", Knight, CType(KittDoors.Scanner, Integer), True, Knight.Door(CType(KittDoors.Scanner, VehicleDoor)).Angle + 0.067)
+                            doortime2 = doortime2 + 0.066
                             doorangle2 = Knight.Door(CType(KittDoors.Scanner, VehicleDoor)).Angle
                         End If
                     Else
@@ -163,8 +163,8 @@ Public Class KnightRider
                             Knight.Door(CType(KittDoors.Lights, VehicleDoor)).Angle = 1.1F
                         End If
                         If doortime2 < 1 Then
-                            Native.Function.Call("CONTROL_CAR_DOOR", Knight, CType(KittDoors.Scanner, Integer), True, (Knight.Door(CType(KittDoors.Scanner, VehicleDoor)).Angle + (0.067)))
-                            doortime2 = doortime2 + (0.066)
+                            Native.Function.Call("CONTROL_CAR_DOOR", Knight, CType(KittDoors.Scanner, Integer), True, Knight.Door(CType(KittDoors.Scanner, VehicleDoor)).Angle + 0.067)
+                            doortime2 = doortime2 + 0.066
                             doorangle2 = Knight.Door(CType(KittDoors.Scanner, VehicleDoor)).Angle
                         End If
                     End If
@@ -172,8 +172,8 @@ Public Class KnightRider
                     ' 1. When the angle drops below 0, doortime2 returns to 0 and the sweep starts
                     ' again, giving a continuous back-and-forth.
                     If doortime2 > 1 Then
-                        Native.Function.Call("CONTROL_CAR_DOOR", Knight, CType(KittDoors.Scanner, Integer), True, (Knight.Door(CType(KittDoors.Scanner, VehicleDoor)).Angle - (0.063)))
-                        doortime2 = doortime2 + (0.066)
+                        Native.Function.Call("CONTROL_CAR_DOOR", Knight, CType(KittDoors.Scanner, Integer), True, Knight.Door(CType(KittDoors.Scanner, VehicleDoor)).Angle - 0.063)
+                        doortime2 = doortime2 + 0.066
                         doorangle2 = Knight.Door(CType(KittDoors.Scanner, VehicleDoor)).Angle
                         If doorangle2 < 0 Then
                             doortime2 = 0
@@ -186,8 +186,8 @@ Public Class KnightRider
                 If Exists(doorangle3) Then
                     If SPMode.Extras(6).Enabled Then
                         If doortime3 < 1 Then
-                            Native.Function.Call("CONTROL_CAR_DOOR", SPMode, CType(KittDoors.Scanner, Integer), True, (SPMode.Door(CType(KittDoors.Scanner, VehicleDoor)).Angle + (0.066)))
-                            doortime3 = doortime3 + (0.066)
+                            Native.Function.Call("CONTROL_CAR_DOOR", SPMode, CType(KittDoors.Scanner, Integer), True, SPMode.Door(CType(KittDoors.Scanner, VehicleDoor)).Angle + 0.066)
+                            doortime3 = doortime3 + 0.066
                             doorangle3 = SPMode.Door(CType(KittDoors.Scanner, VehicleDoor)).Angle
                         End If
                     Else
@@ -196,14 +196,14 @@ Public Class KnightRider
                             SPMode.Door(CType(KittDoors.Lights, VehicleDoor)).Angle = 1.1F
                         End If
                         If doortime3 < 1 Then
-                            Native.Function.Call("CONTROL_CAR_DOOR", SPMode, CType(KittDoors.Scanner, Integer), True, (SPMode.Door(CType(KittDoors.Scanner, VehicleDoor)).Angle + (0.066)))
-                            doortime3 = doortime3 + (0.066)
+                            Native.Function.Call("CONTROL_CAR_DOOR", SPMode, CType(KittDoors.Scanner, Integer), True, SPMode.Door(CType(KittDoors.Scanner, VehicleDoor)).Angle + 0.066)
+                            doortime3 = doortime3 + 0.066
                             doorangle3 = SPMode.Door(CType(KittDoors.Scanner, VehicleDoor)).Angle
                         End If
                     End If
                     If doortime3 > 1 Then
-                        Native.Function.Call("CONTROL_CAR_DOOR", SPMode, CType(KittDoors.Scanner, Integer), True, (SPMode.Door(CType(KittDoors.Scanner, VehicleDoor)).Angle - (0.063)))
-                        doortime3 = doortime3 + (0.066)
+                        Native.Function.Call("CONTROL_CAR_DOOR", SPMode, CType(KittDoors.Scanner, Integer), True, SPMode.Door(CType(KittDoors.Scanner, VehicleDoor)).Angle - 0.063)
+                        doortime3 = doortime3 + 0.066
                         doorangle3 = SPMode.Door(CType(KittDoors.Scanner, VehicleDoor)).Angle
                         If doorangle3 < 0 Then
                             doortime3 = 0
@@ -323,11 +323,11 @@ Public Class KnightRider
 
                     SPMode.Heading = Player.Character.Heading
                     SPMode.Dirtyness = 0.0F
-                    SPMode.Heading = CSng(KHeading)
+                    SPMode.Heading = KHeading
                     ' The quaternion is applied after both heading writes, so it sets the final
                     ' orientation.
                     SPMode.RotationQuaternion = rot2
-                    SPMode.Speed = CSng(Speed)
+                    SPMode.Speed = Speed
                     SuperPMode = True
 
                     SPMode.Door(VehicleDoor.Hood).Angle = CSng(HoodAngle)
@@ -412,9 +412,9 @@ Public Class KnightRider
                     Knight.Heading = Player.Character.Heading
 
                     Knight.Dirtyness = 0.0F
-                    Knight.Heading = CSng(KHeading)
+                    Knight.Heading = KHeading
                     Knight.RotationQuaternion = rot2
-                    Knight.Speed = CSng(Speed)
+                    Knight.Speed = Speed
                     SuperPMode = False
 
                     Knight.Door(VehicleDoor.Hood).Angle = CSng(HoodAngle)
@@ -610,16 +610,16 @@ Public Class KnightRider
             If Not SPMA Then
                 If Knight.LightsOn Then
                     If doortime < 1 Then
-                        Native.Function.Call("CONTROL_CAR_DOOR", Knight, CType(KittDoors.Lights, Integer), True, (Knight.Door(CType(KittDoors.Lights, VehicleDoor)).Angle + (0.101)))
-                        doortime = doortime + (0.1)
+                        Native.Function.Call("CONTROL_CAR_DOOR", Knight, CType(KittDoors.Lights, Integer), True, Knight.Door(CType(KittDoors.Lights, VehicleDoor)).Angle + 0.101)
+                        doortime = doortime + 0.1
                         doorangle = Knight.Door(CType(KittDoors.Lights, VehicleDoor)).Angle
                     End If
                 Else
                     ' Closing starts only after the panel has fully opened (doortime above 1).
                     ' doortime resets once the angle reaches 0.
                     If doortime > 1 Then
-                        Native.Function.Call("CONTROL_CAR_DOOR", Knight, CType(KittDoors.Lights, Integer), True, (Knight.Door(CType(KittDoors.Lights, VehicleDoor)).Angle - (0.101)))
-                        doortime = doortime + (0.1)
+                        Native.Function.Call("CONTROL_CAR_DOOR", Knight, CType(KittDoors.Lights, Integer), True, Knight.Door(CType(KittDoors.Lights, VehicleDoor)).Angle - 0.101)
+                        doortime = doortime + 0.1
                         doorangle = Knight.Door(CType(KittDoors.Lights, VehicleDoor)).Angle
                         If doorangle <= 0 Then
                             doortime = 0

@@ -130,7 +130,7 @@ Public Class NativeCalls : Inherits Script
         For i As Integer = 0 To 1
             If Car1.Door(i).isDamaged Then
                 If Car2.Door(i).isDamaged = False Then
-                    Car2.Door(i.ToString()).Break()
+                    Car2.Door(i).Break()
                 End If
             End If
         Next

@@ -68,7 +68,7 @@ Public Class RC
                 Exit Sub
             End If
             With DeLoreans.List(DeLoreans.ActiveCar)
-                If DeLoreans.CarCount = False Then
+                If DeLoreans.CarCount = 0 Then
                     Dim FoundCar As Vehicle = World.GetClosestVehicle(Player.Character.Position, 5.0F)
                     If FoundCar = Nothing Then
                         Exit Sub

@@ -564,29 +564,29 @@ Public Class TCs
         ' Slots 1 to 12 follow typing order: month, day, year, hour, minute. Typing 1,0,2,1 puts
         ' 10 in the month and 21 in the day.
         Select Case PosInput
-            Case "1"
+            Case 1
                 mm1 = num
-            Case "2"
+            Case 2
                 mm2 = num
-            Case "3"
+            Case 3
                 d1 = num
-            Case "4"
+            Case 4
                 d2 = num
-            Case "5"
+            Case 5
                 y1 = num
-            Case "6"
+            Case 6
                 y2 = num
-            Case "7"
+            Case 7
                 y3 = num
-            Case "8"
+            Case 8
                 y4 = num
-            Case "9"
+            Case 9
                 h1 = num
-            Case "10"
+            Case 10
                 h2 = num
-            Case "11"
+            Case 11
                 m1 = num
-            Case "12"
+            Case 12
                 m2 = num
         End Select
 
@@ -830,7 +830,7 @@ Public Class TCs
                         End If
 
                         'Time Travel Loops
-                        If CStr(.OldDestData) <> "" Then
+                        If .OldDestData <> "" Then
                             If Not Player.Character.isInVehicle(.Car) Then
                                 ' JustTravelled is cleared once the active car's travel effect
                                 ' reaches tFX 60, or at once with instant travel.

@@ -537,19 +537,19 @@ Public Class TTMenu
                                 My.Settings.SpeedoType = 2
                                 ConfFile.SetValue("SpeedoType", "SETTINGS", My.Settings.SpeedoType)
                                 ConfFile.Save()
-                                MainMenu.updateDescription(2, "  Speedo Style              < Analog >")
+                                MainMenu.updateDescription("2", "  Speedo Style              < Analog >")
                             Case 1
                                 ' passo ad both
                                 My.Settings.SpeedoType = 0
                                 ConfFile.SetValue("SpeedoType", "SETTINGS", My.Settings.SpeedoType)
                                 ConfFile.Save()
-                                MainMenu.updateDescription(2, "  Speedo Style                  < Both >")
+                                MainMenu.updateDescription("2", "  Speedo Style                  < Both >")
                             Case 2
                                 ' passo a digital
                                 My.Settings.SpeedoType = 1
                                 ConfFile.SetValue("SpeedoType", "SETTINGS", My.Settings.SpeedoType)
                                 ConfFile.Save()
-                                MainMenu.updateDescription(2, "  Speedo Style               < Digital >")
+                                MainMenu.updateDescription("2", "  Speedo Style               < Digital >")
                         End Select
 
 
@@ -560,19 +560,19 @@ Public Class TTMenu
                                 My.Settings.SpeedoType = 1
                                 ConfFile.SetValue("SpeedoType", "SETTINGS", My.Settings.SpeedoType)
                                 ConfFile.Save()
-                                MainMenu.updateDescription(2, "  Speedo Style               < Digital >")
+                                MainMenu.updateDescription("2", "  Speedo Style               < Digital >")
                             Case 1
                                 ' passo ad analog
                                 My.Settings.SpeedoType = 2
                                 ConfFile.SetValue("SpeedoType", "SETTINGS", My.Settings.SpeedoType)
                                 ConfFile.Save()
-                                MainMenu.updateDescription(2, "  Speedo Style              < Analog >")
+                                MainMenu.updateDescription("2", "  Speedo Style              < Analog >")
                             Case 2
                                 ' passo a both
                                 My.Settings.SpeedoType = 0
                                 ConfFile.SetValue("SpeedoType", "SETTINGS", My.Settings.SpeedoType)
                                 ConfFile.Save()
-                                MainMenu.updateDescription(2, "  Speedo Style                 < Both >")
+                                MainMenu.updateDescription("2", "  Speedo Style                 < Both >")
                         End Select
                     End If
                 Case 3
@@ -909,7 +909,7 @@ Public Class TTMenu
         ' Only time machines are announced to the script identified by MainGUID as "newcar" and
         ' given their first engine start. Any other model is just spawned and entered.
         If isTimeMachine(SpawnedCar) Then
-            SendScriptCommand(My.Settings.MainGUID, "newcar", CObj(SpawnedCar))
+            SendScriptCommand(My.Settings.MainGUID, "newcar", SpawnedCar)
             EngineState.FirstEngineOn(SpawnedCar)
         End If
 
@@ -991,7 +991,7 @@ Public Class TTMenu
         SpawnedCar.Door(VehicleDoor.Hood).Angle = 0.5
 
         If isTimeMachine(SpawnedCar) Then
-            SendScriptCommand(My.Settings.MainGUID, "newcar", CObj(SpawnedCar))
+            SendScriptCommand(My.Settings.MainGUID, "newcar", SpawnedCar)
             EngineState.FirstEngineOn(SpawnedCar)
         End If
 
@@ -1109,7 +1109,7 @@ Public Class TTMenu
                         Game.WaitInCurrentScript(1000)
                         AudioPlayer.Play(Sounds.KittGetIn, "")
 
-                        KnightRider.Knight.Door((VehicleDoor.FrontLeftDoor)).Angle = 0.5
+                        KnightRider.Knight.Door(VehicleDoor.FrontLeftDoor).Angle = 0.5
                         KnightRider.Knight.CanBeVisiblyDamaged = False
                         KnightRider.Knight.CanBeDamaged = False
                         KnightRider.Knight.CanTiresBurst = False
