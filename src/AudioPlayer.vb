@@ -7,16 +7,13 @@ Public Class AudioPlayer
     ''' Sound must be the same path string that was given to Play, because that path is the alias.
     ''' </summary>
     Public Shared Sub StopAudio(ByVal Sound As String)
-        Dim [alias] As String = Sound
-        mciSendString("stop " & [alias], Nothing, 0, IntPtr.Zero)
+        mciSendString("stop " & Sound, Nothing, 0, IntPtr.Zero)
     End Sub
     Public Shared Sub PauseAudio(ByVal sound As String)
-        Dim [alias] As String = sound
-        mciSendString("pause " & [alias], Nothing, 0, IntPtr.Zero)
+        mciSendString("pause " & sound, Nothing, 0, IntPtr.Zero)
     End Sub
     Public Shared Sub ResumeAudio(ByVal sound As String)
-        Dim [alias] As String = sound
-        mciSendString("resume " & [alias], Nothing, 0, IntPtr.Zero)
+        mciSendString("resume " & sound, Nothing, 0, IntPtr.Zero)
     End Sub
     ''' <summary>
     ''' The alias argument is always replaced by Sound. Closing first lets a sound that is still

@@ -82,14 +82,13 @@ Public Class EngineState
                     With CarStructure.DeLoreans.List(CarStructure.DeLoreans.ActiveCar)
                         If Not .OnTimeTravel Then
                             If Exists(.Car) Then
-                                Dim rx As New Random
                                 Dim r As New Random
                                 ' Stall countdown. Random.Next excludes its upper bound, so the
                                 ' stall comes 10 to 19 ticks after DeadCounterOn is set. tDead
                                 ' counts ticks here.
                                 If DeadCounterOn Then
                                     If RandomDefined = 0 Then
-                                        RandomDefined = rx.Next(10, 20)
+                                        RandomDefined = r.Next(10, 20)
                                     Else
                                         If tDead = RandomDefined Then
                                             ' The stop sound and the TCsOn change happen only if

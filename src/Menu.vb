@@ -16,8 +16,6 @@ Public Class Menu
 	Public indexredef As Short = 127
     Private items As New List(Of TMenuItem)
 	
-	Private tmpItem As TMenuItem
-	
     Public textColor As Color = Color.White
     Public textShadowColor As Color = Color.Black
     Public textBackColor As Color = Color.FromArgb(100, 0, 0, 0)
@@ -84,9 +82,7 @@ Public Class Menu
 	''' "2000", "13").
 	''' </summary>
 	Public Sub addItem(ByVal InMenu As Integer, ByVal sName As String, ByVal sDescr As String, Optional ByVal sDescrAdd As String = "", Optional ByVal sImg As String = "")
-		tmpItem = new TMenuItem(InMenu, sName, sDescr, sDescrAdd, sImg)
-		tmpItem.descriptionAdd = sDescrAdd
-		items.Add(tmpItem)
+		items.Add(New TMenuItem(InMenu, sName, sDescr, sDescrAdd, sImg))
 	End Sub
 	
 	Public Sub updateDescription(ByVal sName As String, ByVal sNewDescr As String)

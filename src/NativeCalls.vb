@@ -81,7 +81,6 @@ Public Class NativeCalls : Inherits Script
         Ped.Animation.Play(AnimationSet, AnimName, Speed, flag1 Or flag2 Or flag3 Or flag4)
     End Sub
     Public Shared Sub PlayAnimationInCar(ByVal Ped As Ped, ByVal AnimSet As String, ByVal AnimName As String, ByVal Speed As Single, Optional ByVal IsLoop As Boolean = False, Optional ByVal InsideCar As Boolean = False, Optional ByVal CanWalk As Boolean = False)
-        Dim AnimationSet As New AnimationSet(AnimSet)
         ' This native receives the set and animation names as strings, with fixed values for the
         ' other arguments.
         [Function].Call("TASK_PLAY_ANIM_SECONDARY_IN_CAR", Ped, AnimSet, AnimName, Speed, False, True, False, False)
@@ -90,18 +89,13 @@ Public Class NativeCalls : Inherits Script
         Ped.Task.ClearAllImmediately()
     End Sub
     Public Shared Function IsPlayingAnim(ByVal PChar As Ped, ByVal AnimSet As String, ByVal AnimName As String) As Boolean
-        Dim Returnvalue As Boolean = [Function].Call(Of Boolean)("IS_CHAR_PLAYING_ANIM", PChar, AnimSet, AnimName)
-        Return Returnvalue
+        Return [Function].Call(Of Boolean)("IS_CHAR_PLAYING_ANIM", PChar, AnimSet, AnimName)
     End Function
     ''' <summary>
     ''' Returns the effect handle the native gives back. Keep it to pass to StopPTFX later.
     ''' </summary>
     Public Shared Function StartPTFXOnVeh(ByVal PTFX As String, ByVal Vehicle As GTA.Vehicle, ByVal XPos As Double, ByVal YPos As Double, ByVal ZPos As Double, ByVal Yaw As Double, ByVal Pitch As Double, ByVal Roll As Double, ByVal FxScale As Double) As Integer
-        Dim Returnvalue As Integer
-        With CarStructure.DeLoreans.List(CarStructure.DeLoreans.ActiveCar)
-            Returnvalue = [Function].Call(Of Integer)("START_PTFX_ON_VEH", PTFX, Vehicle, XPos, YPos, ZPos, Yaw, Pitch, Roll, FxScale)
-        End With
-        Return Returnvalue
+        Return [Function].Call(Of Integer)("START_PTFX_ON_VEH", PTFX, Vehicle, XPos, YPos, ZPos, Yaw, Pitch, Roll, FxScale)
     End Function
     ''' <summary>
     ''' PTFX is the handle returned by StartPTFXOnVeh.
@@ -143,8 +137,7 @@ Public Class NativeCalls : Inherits Script
         End If
     End Function
     Public Shared Function GetCarRadio()
-        Dim Returnvalue As Integer = [Function].Call(Of Integer)("GET_PLAYER_RADIO_STATION_INDEX")
-        Return Returnvalue
+        Return [Function].Call(Of Integer)("GET_PLAYER_RADIO_STATION_INDEX")
     End Function
     Public Shared Function SetCarRadio(ByVal RadioID As Integer)
         [Function].Call("RETUNE_RADIO_TO_STATION_INDEX", RadioID)
@@ -371,8 +364,7 @@ Public Class NativeCalls : Inherits Script
                 End If
             End If
         Loop While Not [Function].Call(Of Boolean)("HAS_MODEL_LOADED", ModelID)
-        Vehicle = World.CreateVehicle(Model, SpawnPos)
-        Return Vehicle
+        Return World.CreateVehicle(Model, SpawnPos)
     End Function
     Public Shared Function AddExplosion(ByVal Position As Vector3, ByVal ExplosionType As Integer, ByVal Radius As Single, ByVal Audio As Boolean, ByVal Visible As Boolean, ByVal CameraShake As Single)
         ' The native takes an "invisible" flag, so Visible is inverted.

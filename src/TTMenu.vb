@@ -95,7 +95,6 @@ Public Class TTMenu
         Dim strSpeedo As String
         Dim strTac As String
         Dim strBlinkC As String
-        Dim strs As Integer = My.Settings.Size
         If My.Settings.BackGroundStyle <> 0 Then
             ShowBG = "  HUD Style                            < " & My.Settings.BackGroundStyle & " >"
         Else
@@ -131,7 +130,7 @@ Public Class TTMenu
         MainMenu.addItem(99, "99", "Settings", "", "") ' sezione
 
         MainMenu.addItem(0, "0", "  HUD Style                          < " & My.Settings.BackGroundStyle & " >", "", "")
-        MainMenu.addItem(1, "1", "  HUD Size                         ", "< " & strs & " >", "")
+        MainMenu.addItem(1, "1", "  HUD Size                         ", "< " & My.Settings.Size & " >", "")
         MainMenu.addItem(2, "2", strSpeedo, "", "")
         MainMenu.addItem(3, "3", strBlinkC, "", "")
         MainMenu.addItem(4, "4", "  Tachometer Enabled     " & strTac, "", "")

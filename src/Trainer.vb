@@ -174,8 +174,6 @@ Public Class Trainer
 
                     If My.Settings.TachometerEnabled AndAlso My.Settings.Display = True Then
 
-                        Dim IsDeloreanBroken As Boolean = False
-                        Dim RPMRatio As Double = 3 * Player.Character.CurrentVehicle.CurrentRPM / (Player.Character.CurrentVehicle.CurrentRPM * 2)
                         If Player.Character.CurrentVehicle.Model = My.Settings.DELHOV Then
 
                             'DRAWS TACHOMETER THAT IS ABOVE THE FAKE SPEEDOMETER
