@@ -185,8 +185,6 @@ Public Class ChangeSize
             tKeys.Stop()
             ChangingOn = False
             My.Settings.ChangingSize = False
-        Else
-
         End If
         ' Leaving with these keys keeps the current size. Only a second Press puts the old size
         ' back.

@@ -216,16 +216,9 @@ Public Class KnightRider
                 My.Computer.Audio.Stop()
             End If
 
-            If Not Player.Character.isSittingInVehicle AndAlso Player.Character.isGettingIntoAVehicle Then
-                Dim toact3 = World.GetClosestVehicle(Player.Character.Position, 10)
-                If Exists(toact3) AndAlso toact3 = Knight Or toact3 = SPMode Then
-                End If
-            End If
             If IsInConv Then
                 If ConvTime < 19 Then
                     ConvTime = 1
-                Else
-
                 End If
             End If
         End If
@@ -245,22 +238,13 @@ Public Class KnightRider
                     If ScannerMode = 0 Then
                         My.Computer.Audio.Play(AudioFolder & Sounds.KittScanner, AudioPlayMode.BackgroundLoop)
                         ScannerMode = 1
-                        If Player.WantedLevel = 0 Then
-                        End If
                     ElseIf ScannerMode = 1 Then
                         My.Computer.Audio.Play(AudioFolder & Sounds.Mute, AudioPlayMode.Background)
                         ScannerMode = 2
-                        If Player.WantedLevel = 0 Then
-                        End If
                     ElseIf ScannerMode = 2 Then
                         ScannerMode = 0
-                        If Player.WantedLevel = 0 Then
-                        End If
                     End If
                 End If
-            End If
-        Else
-            If Player.WantedLevel = 0 Then
             End If
         End If
     End Sub
@@ -477,7 +461,6 @@ Public Class KnightRider
                     Else
                         EnterSound_Playaudio()
                     End If
-                Else
                 End If
             End If
         Else
@@ -669,7 +652,6 @@ Public Class KnightRider
                             ' The direction is taken at launch, so steering afterwards does not
                             ' turn the rocket.
                             Rock = Player.Character.CurrentVehicle.Direction
-                            Rock.X = Player.Character.CurrentVehicle.Direction.X
 
                             If Exists(Rocket) Then
                                 Effect1 = Native.Function.Call(Of Integer)("START_PTFX_ON_OBJ", "weap_rocket_player", Rocket, 0, 0, 0, 0, 0, 0, 0.8)

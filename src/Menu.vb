@@ -88,9 +88,9 @@ Public Class Menu
 	Public Sub updateDescription(ByVal sName As String, ByVal sNewDescr As String)
 		If sName<> "" Then
 			For Each item As TMenuItem In items
-				' VB reads this as (item.name = sName) = True, a plain equality test. Only the
-				' first item with that name is changed, and nothing happens when no name matches.
-				If item.name = sName = True Then
+				' Only the first item with that name is changed, and nothing happens when no name
+				' matches.
+				If item.name = sName Then
 					item.description = sNewDescr
 					Exit For
 				End If
@@ -105,7 +105,7 @@ Public Class Menu
 	Public Sub updateAdditionalDescription(ByVal sName As String, ByVal sNewDescr As String)
 		If sName<> "" Then
 			For Each item As TMenuItem In items
-				If item.name = sName = True Then
+				If item.name = sName Then
 					item.descriptionAdd = sNewDescr
 					Exit For
 				End If

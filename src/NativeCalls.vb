@@ -76,7 +76,7 @@ Public Class NativeCalls : Inherits Script
         If CanWalk Then
             flag3 = AnimationFlags.Unknown09 : flag4 = AnimationFlags.Unknown11
         Else
-            flag3 = AnimationFlags.None And flag3 = AnimationFlags.None
+            flag3 = AnimationFlags.None : flag4 = AnimationFlags.None
         End If
         Ped.Animation.Play(AnimationSet, AnimName, Speed, flag1 Or flag2 Or flag3 Or flag4)
     End Sub
@@ -129,8 +129,7 @@ Public Class NativeCalls : Inherits Script
             End If
         Next
         ' When HaveMrFusion is True, trunk damage is not copied.
-        If HaveMrFusion Then
-        ElseIf Car1.Door(VehicleDoor.Trunk).isDamaged Then
+        If Not HaveMrFusion AndAlso Car1.Door(VehicleDoor.Trunk).isDamaged Then
             If Car2.Door(VehicleDoor.Trunk).isDamaged = False Then
                 Car2.Door(VehicleDoor.Trunk).Break()
             End If

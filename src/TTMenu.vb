@@ -1,7 +1,5 @@
 Imports GTA
 Imports GTA.Native
-Imports System.IO.IsolatedStorage
-Imports System.Security.Permissions
 Imports System.Drawing
 Imports System.Windows.Forms
 
@@ -95,11 +93,7 @@ Public Class TTMenu
         Dim strSpeedo As String
         Dim strTac As String
         Dim strBlinkC As String
-        If My.Settings.BackGroundStyle <> 0 Then
-            ShowBG = "  HUD Style                            < " & My.Settings.BackGroundStyle & " >"
-        Else
-            ShowBG = "  HUD Style                            < " & My.Settings.BackGroundStyle & " >"
-        End If
+        ShowBG = "  HUD Style                            < " & My.Settings.BackGroundStyle & " >"
         If My.Settings.TachometerEnabled Then
             strTac = "< Yes >"
         Else
@@ -405,7 +399,7 @@ Public Class TTMenu
     ' menu navigation
     Private Sub MainMenuNavigation(ByVal sender As Object, ByVal e As GTA.KeyEventArgs) Handles Me.KeyDown
         ' The main menu opens only while no submenu is showing, and character control is taken
-        ' away so the navigation keys do not also move the player. Closing at 394 hands control
+        ' away so the navigation keys do not also move the player. Closing the menu hands control
         ' back.
         If MainMenu.bMenuON = False Then
 
@@ -415,13 +409,6 @@ Public Class TTMenu
                         MainMenu.bMenuON = True
                         Player.CanControlCharacter = False
                     End If
-                End If
-
-            ElseIf e.Key = Keys.Back Then
-                If RedefKeyMenu.bMenuON = True Then
-                    If IsRedefining = False Then
-                    End If
-
                 End If
             End If
 
@@ -1156,7 +1143,6 @@ Public Class TTMenu
 
 
                         End Try
-                    Else
                     End If
                 End If
 

@@ -187,11 +187,7 @@ Public Class Trainer
                                 e.Graphics.DrawSprite(AnalogNeedle, ChangeSize.pNeedle(0).X, ChangeSize.pNeedle(0).Y, ChangeSize.pNeedle(0).Width, ChangeSize.pNeedle(0).Height, CSng(Hover.RPM))
                             End If
                         Else
-                            If Player.Character.CurrentVehicle.Model = My.Settings.DELNOR Then
-                                Hover.RPM = EngineState.GetEngineRPM(Player.Character.CurrentVehicle)
-                            Else
-                                Hover.RPM = EngineState.GetEngineRPM(Player.Character.CurrentVehicle)
-                            End If
+                            Hover.RPM = EngineState.GetEngineRPM(Player.Character.CurrentVehicle)
                             'DRAWS TACHOMETER THAT IS ABOVE THE FAKE SPEEDOMETER
                             If My.Settings.SpeedoType = 0 Or My.Settings.SpeedoType = 2 Then
                                 e.Graphics.DrawSprite(RPMTachometer, ChangeSize.pRPMTacho)
