@@ -192,20 +192,18 @@ Public Class Fuel
 
     Private Sub Fuel_PerFrameDrawing(ByVal sender As Object, ByVal e As GTA.GraphicsEventArgs) _
         Handles Me.PerFrameDrawing
-        With CarStructure.DeLoreans.List
-            If Exists(CarStructure.DeLoreans.List(FuelCar).Car) Then
-                If MrFusionState = 1 Then
-                    If CarStructure.DeLoreans.List(FuelCar).Car.Door(VehicleDoor.Trunk).Angle < 1.0F Then
-                        CarStructure.DeLoreans.List(FuelCar).Car.Door(VehicleDoor.Trunk).Angle += 0.15
-                    Else
-                        MrFusionState = 2
-                    End If
-                ElseIf MrFusionState = -1 Then
-                    If CarStructure.DeLoreans.List(FuelCar).Car.Door(VehicleDoor.Trunk).Angle > 0.0F Then _
-                        CarStructure.DeLoreans.List(FuelCar).Car.Door(VehicleDoor.Trunk).Angle -= 0.2
+        If Exists(CarStructure.DeLoreans.List(FuelCar).Car) Then
+            If MrFusionState = 1 Then
+                If CarStructure.DeLoreans.List(FuelCar).Car.Door(VehicleDoor.Trunk).Angle < 1.0F Then
+                    CarStructure.DeLoreans.List(FuelCar).Car.Door(VehicleDoor.Trunk).Angle += 0.15
+                Else
+                    MrFusionState = 2
                 End If
+            ElseIf MrFusionState = -1 Then
+                If CarStructure.DeLoreans.List(FuelCar).Car.Door(VehicleDoor.Trunk).Angle > 0.0F Then _
+                    CarStructure.DeLoreans.List(FuelCar).Car.Door(VehicleDoor.Trunk).Angle -= 0.2
             End If
-        End With
+        End If
 
         If Player.Character.isSittingInVehicle Then
             If My.Settings.Display Then

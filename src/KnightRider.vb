@@ -266,7 +266,7 @@ Public Class KnightRider
                         ScannerMode = 0
                         My.Computer.Audio.Stop()
                     End If
-                    If (IsInConv) Then
+                    If IsInConv Then
                         Exit Sub
                     End If
 
@@ -368,7 +368,7 @@ Public Class KnightRider
                         ScannerMode = 0
                         My.Computer.Audio.Stop()
                     End If
-                    If (IsInConv) Then
+                    If IsInConv Then
                         Exit Sub
                     End If
 
@@ -726,7 +726,7 @@ Public Class KnightRider
                         NativeCalls.Msg("AutoCruise active", 5000, False, False)
 
                         Wayp = Game.GetWaypoint()
-                        If (Wayp Is Nothing) Then
+                        If Wayp Is Nothing Then
                             NativeCalls.Msg("Set a Waypoint first!", 4000, False, False)
                             AudioPlayer.Play(Sounds.KittWhereGoing, "")
                         Else

@@ -74,8 +74,6 @@ Public Class RC
                         Exit Sub
                     ElseIf isTimeMachine(FoundCar) Then
                         SendScriptCommand(My.Settings.MainGUID, "newcar", FoundCar, "rc")
-                    Else
-                        Exit Sub
                     End If
                 ElseIf DeLoreans.OnRC = False And (DeLoreans.List(DeLoreans.ActiveCar).OnTimeTravel = False Or .SteamOn = True) And Player.Character.isInVehicle = False And DeLoreans.List(DeLoreans.ActiveCar).OnRCTT = False Then
                     DeLoreans.OnRC = True
@@ -111,14 +109,8 @@ Public Class RC
                     Player.Character.Task.ClearAll()
                     ReadyToLock = True
                     DeloreanEngineStart(.Car, True, True)
-                    Exit Sub
-                Else
-                    Exit Sub
                 End If
             End With
-            Exit Sub
-        Else
-            Exit Sub
         End If
     End Sub
     Public Sub StopRC()
