@@ -10,7 +10,7 @@ Public Class KnightRider
     ''' ScannerMode is 0 (off), 1 or 2. SPMA is True while the pursuit body is the one being driven.
     ''' </summary>
     Public Shared doortime As Double = 0, doorangle As Double, doortime2 As Double = 0, doortime3 As Double = 0, doorangle2 As Double, doorangle3 As Double, cdoorangle As Double, HoodAngle As Double, Dest As Vector3, PDest As Vector3, PPos As Vector3, pos As Vector3, ZPos As Vector3, Dir As Vector3, Knight As Vehicle, CHead As Integer, SPMode As Vehicle, NearCar As Vehicle, Offset1 As Vector3, Rock As Vector3, lightangle As Integer, lighttime As Integer, Speed As Integer, KHeading As Integer, Driving As Integer, Head As Integer, WeaponType As Integer, Wayp As Blip, KittBlip As Blip, timeOut As Short = 0, SPMA As Boolean, IsInConv As Boolean = False, SCOn As Boolean, SuperPMode As Boolean, ConvTime As Integer = 0, EnterSoundPlayed As Boolean = False, VoicePlayed As Boolean = False, TurboB As Boolean = False, SYPlay As Boolean = False, Kitt As String = "KittNC", SPM As String = "KittSPM", ScannerKitt As Boolean = False, DueRuoteKitt As Boolean = False, KRSpawn As Boolean = False, ACEn As Boolean = False, PursMode As Boolean = False, ConversionDone As Boolean = False, ScannerMode As Integer = 0, TDoor As Boolean = False, OnTwoWheels As Boolean = False, RocketLaunched As Boolean = False
-    Public Shared Hydraulic As Boolean = False, ACPedInt As Integer, ACPedStr = "M_Y_BOUNCER_02", ped1 As Ped, ped2 As Ped, TPed As Ped, SPed As Ped, MPed As Ped, PModel As Model, NCBlip As Blip, SPMBlip As Blip, Rocket As GTA.Object, Rocket2 As GTA.Object, Effect1 As Integer, Effect2 As Integer
+    Public Shared Hydraulic As Boolean = False, ACPedInt As Integer, ACPedStr = "M_Y_BOUNCER_02", CruiseDriver As Ped, ped2 As Ped, TPed As Ped, SPed As Ped, MPed As Ped, PModel As Model, NCBlip As Blip, SPMBlip As Blip, Rocket As GTA.Object, Rocket2 As GTA.Object, Effect1 As Integer, Effect2 As Integer
     ''' <summary>
     ''' Key is overwritten by every key handler. Each handler reloads it right before comparing, so
     ''' its value only holds within a single handler call.
@@ -736,10 +736,10 @@ Public Class KnightRider
                             ' Knight to Dest at speed 60, and ACDest is started after a short
                             ' wait.
                             Player.Character.WarpIntoVehicle(Knight, VehicleSeat.RightFront)
-                            ped1 = World.CreatePed("M_Y_BOUNCER_02", Player.Character.Position)
-                            ped1.Visible = False
-                            ped1.WarpIntoVehicle(Knight, VehicleSeat.Driver)
-                            ped1.Task.DriveTo(Knight, Dest, 60, False)
+                            CruiseDriver = World.CreatePed("M_Y_BOUNCER_02", Player.Character.Position)
+                            CruiseDriver.Visible = False
+                            CruiseDriver.WarpIntoVehicle(Knight, VehicleSeat.Driver)
+                            CruiseDriver.Task.DriveTo(Knight, Dest, 60, False)
                             Wait(500)
                             Driving = 1
                             ACDest.Start()
@@ -750,7 +750,7 @@ Public Class KnightRider
                         Do
                             If e.Key = Key AndAlso ACEn Then
                                 ACEn = False
-                                ped1.Delete()
+                                CruiseDriver.Delete()
                                 Player.Character.WarpIntoVehicle(Knight, VehicleSeat.Driver)
                                 AudioPlayer.Play(Sounds.KittArr, "")
                                 Exit Do
@@ -764,8 +764,8 @@ Public Class KnightRider
             ' Leaving the car while autopilot is on cancels it and removes the driver ped.
             If ACEn Then
                 ACEn = False
-                If Exists(ped1) Then
-                    ped1.Delete()
+                If Exists(CruiseDriver) Then
+                    CruiseDriver.Delete()
                 End If
             End If
         End If

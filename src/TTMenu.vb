@@ -1037,7 +1037,7 @@ Public Class TTMenu
             ' before a new one is created.
             If Player.Character.isInVehicle(KnightRider.Knight) Then Exit Sub
             If KnightRider.Knight.isSeatFree(VehicleSeat.Driver) = False Then
-                KnightRider.ped1.Delete()
+                KnightRider.CruiseDriver.Delete()
             End If
             NativeCalls.Msg("AutoCruise Active", 5000, False, False)
             KnightRider.KittBlip = KnightRider.Knight.AttachBlip()
@@ -1048,11 +1048,11 @@ Public Class TTMenu
             Loop While Not Native.Function.Call(Of Boolean)("HAS_MODEL_LOADED", New Parameter() {KnightRider.ACPedInt})
             ' The driver is created 4 units in front of the player and hidden, then warped in to
             ' drive KITT at 70 toward the nearest street point.
-            KnightRider.ped1 = GTA.World.CreatePed(KnightRider.ACPedStr, Player.Character.GetOffsetPosition(New Vector3(0, 4, 0)))
-            KnightRider.ped1.Visible = False
-            KnightRider.ped1.WarpIntoVehicle(KnightRider.Knight, VehicleSeat.Driver)
+            KnightRider.CruiseDriver = GTA.World.CreatePed(KnightRider.ACPedStr, Player.Character.GetOffsetPosition(New Vector3(0, 4, 0)))
+            KnightRider.CruiseDriver.Visible = False
+            KnightRider.CruiseDriver.WarpIntoVehicle(KnightRider.Knight, VehicleSeat.Driver)
 
-            KnightRider.ped1.Task.DriveTo(KnightRider.Knight, KnightRider.Dest, 70.0F, False)
+            KnightRider.CruiseDriver.Task.DriveTo(KnightRider.Knight, KnightRider.Dest, 70.0F, False)
             Game.WaitInCurrentScript(500)
             KnightRider.Driving = 1
             ' Polls every 300 ms and blocks the script until the player starts getting into any
@@ -1060,7 +1060,7 @@ Public Class TTMenu
             ' removed, and Driving returns to 0.
             While True
                 If Player.Character.isGettingIntoAVehicle Then
-                    KnightRider.ped1.Delete()
+                    KnightRider.CruiseDriver.Delete()
                     KnightRider.Driving = 0
                     KnightRider.KittBlip.Delete()
                     Exit While
