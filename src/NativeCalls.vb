@@ -347,7 +347,7 @@ Public Class NativeCalls : Inherits Script
     Public Shared Sub DetachCam(ByVal Camera As Camera)
         [Function].Call("UNATTACH_CAM", Camera)
     End Sub
-    Public Shared Function SpawnVehicle(ByVal ModelID As Integer, ByVal Model As String, ByVal SpawnPos As Vector3, ByVal Vehicle As Vehicle, Optional ByVal MsgText As String = "", Optional ByVal LeftUpMsgType As Boolean = False) As Vehicle
+    Public Shared Function SpawnVehicle(ByVal ModelID As Integer, ByVal Model As String, ByVal SpawnPos As Vector3, Optional ByVal MsgText As String = "", Optional ByVal LeftUpMsgType As Boolean = False) As Vehicle
         ' The model is requested and awaited by ModelID but created by the Model name. Both must
         ' name the same model, or the wait covers the wrong one.
         [Function].Call("REQUEST_MODEL", ModelID)

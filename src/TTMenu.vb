@@ -1075,7 +1075,7 @@ Public Class TTMenu
             Try
                 If Player.Character.Exists Then
 
-                    KnightRider.Knight = NativeCalls.SpawnVehicle(My.Settings.KittNC, KnightRider.Kitt, Player.Character.GetOffsetPosition(New Vector3(0, 4, 0)), KnightRider.Knight, "Spawning Knight Rider 2000", False)
+                    KnightRider.Knight = NativeCalls.SpawnVehicle(My.Settings.KittNC, KnightRider.Kitt, Player.Character.GetOffsetPosition(New Vector3(0, 4, 0)), "Spawning Knight Rider 2000", False)
 
                     If Exists(KnightRider.Knight) Then
                         KnightRider.IsInConv = False
@@ -1115,7 +1115,7 @@ Public Class TTMenu
                                 ' The SPMode body is spawned 10 units above the player, made
                                 ' hidden and collision-free, and attached to KITT so it travels
                                 ' with it.
-                                KnightRider.SPMode = NativeCalls.SpawnVehicle(My.Settings.KittSPM, KnightRider.SPM, Player.Character.GetOffsetPosition(New Vector3(0, 4, 10)), KnightRider.SPMode, "", False)
+                                KnightRider.SPMode = NativeCalls.SpawnVehicle(My.Settings.KittSPM, KnightRider.SPM, Player.Character.GetOffsetPosition(New Vector3(0, 4, 10)), "", False)
 
                                 Native.Function.Call("SET_CAR_COLLISION", KnightRider.SPMode, False)
                                 Native.Function.Call("SET_CAR_ENGINE_ON", KnightRider.SPMode, 1, 1)
